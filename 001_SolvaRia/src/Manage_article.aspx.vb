@@ -1,0 +1,294 @@
+Imports System.Data
+Imports System.Data.OleDb
+Imports System.Web.UI.WebControls
+
+Public Class Admin_manage_article
+    Inherits System.Web.UI.Page
+    Protected WithEvents myDG1 As System.Web.UI.WebControls.DataGrid
+    Protected WithEvents pager As Wuqi.Webdiyer.AspNetPager
+    Protected WithEvents ArticleSearcher As Admin_article_search
+
+    Private designerPlaceholderDeclaration As Object
+
+    Private myConn As OleDbConnection
+    Private myCmd As OleDbCommand
+    Private myDR As OleDbDataReader
+    Private myAdapter As OleDbDataAdapter
+    Private myDS As DataSet
+    Private SqlString As String
+    Private COC As CommonOperateClass
+    Public connStr As String
+
+
+#Region " Web Form 设计器生成的代码 "
+    '该调用是 Web 窗体设计器所必需的。
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        AddHandler ArticleSearcher.Click, AddressOf Me.ArticleSearcher_clicked
+        AddHandler Me.Load, AddressOf Me.Page_Load
+    End Sub
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        '在此处放置初始化页的用户代码
+        InitializeComponent()
+    End Sub
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        connStr = System.Configuration.ConfigurationSettings.AppSettings("dbStr") & Server.MapPath((System.Configuration.ConfigurationSettings.AppSettings("dbPath")))
+
+        If Not IsPostBack Then
+            pager.RecordCount = getPageCount()
+            BindData()
+        End If
+
+        '客户端获取焦点
+        NetClientScript.AspNetClinetScriptClass.GetFocus(ArticleSearcher.Controls(1).ClientID, Me)
+    End Sub
+
+    Public Sub ArticleSearcher_clicked(ByVal s As Object, ByVal e As EventArgs)
+        Dim SearchClassID As Integer = ArticleSearcher.SelectedClassValue
+        Dim SearchWord As String = ArticleSearcher.artileTitle
+
+        pager.RecordCount = getPageCount(SearchClassID, SearchWord)
+
+        '绑定数据
+
+        BindSearchData(SearchClassID, SearchWord)
+
+        Me.ViewState("currentclass") = 10
+        Me.ViewState("searchid") = SearchClassID
+        Me.ViewState("searchword") = SearchWord
+    End Sub
+
+    Public Sub BindSearchData(ByVal SearchID As Integer, ByVal SearchWord As String)
+        Dim innerCount As Integer
+        innerCount = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
+        Dim End1 As Integer
+        End1 = innerCount + pager.PageSize
+        Dim PageAfter As Integer
+        '存储PageAfter会使现在的记录无效
+        PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
+        Dim WordCount As Integer
+
+        If pager.CurrentPageIndex = 1 Then
+            If ArticleSearcher.SelectedClassValue = -1 Then
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 order by add_date DESC "
+            Else
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 and article.bc_id=" & CType(SearchID, String) & " order by add_date DESC "
+            End If
+            WordCount = 1
+        Else
+            If ArticleSearcher.SelectedClassValue = -1 Then
+                'add_date不能重复？否则的话不起作用.
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,bc_name,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 order by add_date DESC)) and title like @word2 order by add_date DESC "
+            Else
+                'add_date不能重复？否则的话不起作用.
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,bc_name,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 and bc_id=" & CType(SearchID, String) & " order by add_date DESC)) and title like @word2 and article.bc_id =" & CType(SearchID, String) & " order by add_date DESC "
+            End If
+            WordCount = 2
+        End If
+
+        myConn = New OleDbConnection(connStr)
+        myConn.Open()
+        myCmd = New OleDbCommand(SqlString, myConn)
+        Dim i As Integer
+        For i = 1 To WordCount
+            myCmd.Parameters.Add(New OleDbParameter("@word" & i.ToString, OleDbType.VarWChar))
+            myCmd.Parameters.Item("@word" & i.ToString).Value = "%" & SearchWord & "%"
+        Next
+        myDG1.DataSource = myCmd.ExecuteReader()
+        myDG1.DataBind()
+        myConn.Close()
+
+        '显示分页信息
+        pager.CustomInfoText = "共<font color=blue><b>" & pager.RecordCount.ToString & "</b></font>个记录"
+        pager.CustomInfoText += " 共<font color=blue><b>" & pager.PageCount.ToString & "</b></font>页"
+        pager.CustomInfoText += " 第<font color=red><b>" & pager.CurrentPageIndex.ToString & "</b></font>页"
+    End Sub
+
+    Public Sub BindData()
+        Dim innerCount As Integer
+        innerCount = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
+        Dim End1 As Integer
+        End1 = innerCount + pager.PageSize
+        Dim PageAfter As Integer
+        '存储PageAfter会使现在的记录无效
+        PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
+
+        If pager.CurrentPageIndex = 1 Then
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) order by add_date DESC "
+        Else
+            'add_date不能重复？否则的话不起作用.
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where add_date not in (select top " & CType(PageAfter, String) & " add_date from article order by add_date DESC) order by add_date DESC "
+        End If
+
+        myConn = New OleDbConnection(connStr)
+        myConn.Open()
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myDG1.DataSource = myCmd.ExecuteReader()
+        myDG1.DataBind()
+        myConn.Close()
+
+        '显示分页信息
+        pager.CustomInfoText = "共<font color=blue><b>" & pager.RecordCount.ToString & "</b></font>个记录"
+        pager.CustomInfoText += " 共<font color=blue><b>" & pager.PageCount.ToString & "</b></font>页"
+        pager.CustomInfoText += " 第<font color=red><b>" & pager.CurrentPageIndex.ToString & "</b></font>页"
+    End Sub
+
+    Public Sub BindDataDetail(ByVal classType As String, ByVal ClassID As Integer)
+        Dim innerCount As Integer
+        innerCount = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
+        Dim End1 As Integer
+        End1 = innerCount + pager.PageSize
+        Dim PageAfter As Integer
+        '存储PageAfter会使现在的记录无效
+        PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
+
+        If pager.CurrentPageIndex = 1 Then
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC "
+        Else
+            'add_date不能重复？否则的话不起作用.
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC)) and article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC "
+        End If
+
+        myConn = New OleDbConnection(connStr)
+        myConn.Open()
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myDG1.DataSource = myCmd.ExecuteReader()
+        myDG1.DataBind()
+        myConn.Close()
+
+        '显示分页信息
+        pager.CustomInfoText = "共<font color=blue><b>" & pager.RecordCount.ToString & "</b></font>个记录"
+        pager.CustomInfoText += " 共<font color=blue><b>" & pager.PageCount.ToString & "</b></font>页"
+        pager.CustomInfoText += " 第<font color=red><b>" & pager.CurrentPageIndex.ToString & "</b></font>页"
+    End Sub
+
+    Public Sub ChangePage(ByVal s As Object, ByVal e As Wuqi.Webdiyer.PageChangedEventArgs)
+        pager.CurrentPageIndex = e.NewPageIndex
+
+        '绑定数据
+        If CType(Me.ViewState("currentclass"), Integer) = 0 Then
+            BindData()
+        ElseIf CType(Me.ViewState("currentclass"), Integer) = 10 Then
+            BindSearchData(CType(Me.ViewState("searchid"), Integer), CType(Me.ViewState("searchword"), String))
+        Else
+            BindDataDetail(CType(Me.ViewState("currentclassfield"), String), CType(Me.ViewState("classID"), Integer))
+        End If
+    End Sub
+
+    '获取分页数目,文章目录浏览
+    Public Function getPageCount() As Integer
+        SqlString = "select Count(*) as theCount from article"
+        myConn = New OleDbConnection(connStr)
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myConn.Open()
+        Dim theCount As Double
+        theCount = CType(myCmd.ExecuteScalar, Double)
+        myConn.Close()
+        Return CType(Math.Ceiling(theCount), Integer)
+    End Function
+
+    '文章搜索
+    Public Function getPageCount(ByVal SearchID As Integer, ByVal SearchWord As String) As Integer
+        If ArticleSearcher.SelectedClassValue = -1 Then
+            SqlString = "select Count(*) as theCount from article where title like @word1"
+        Else
+            SqlString = "select Count(*) as theCount from article where title like @word1 and bc_id=" & CType(SearchID, String)
+        End If
+        myConn = New OleDbConnection(connStr)
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myCmd.Parameters.Add(New OleDbParameter("@word1", OleDbType.VarWChar))
+        myCmd.Parameters.Item("@word1").Value = "%" & SearchWord & "%"
+        myConn.Open()
+        Dim theCount As Double
+        theCount = CType(myCmd.ExecuteScalar, Double)
+        myConn.Close()
+        Return CType(Math.Ceiling(theCount), Integer)
+    End Function
+
+    '获取分页数目,重载
+    Public Function getPageCount(ByVal classType As String, ByVal ClassID As Integer) As Integer
+        SqlString = "select Count(*) as theCount from article where " & classType & "=" & CType(ClassID, String)
+        myConn = New OleDbConnection(connStr)
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myConn.Open()
+        Dim theCount As Double
+        theCount = CType(myCmd.ExecuteScalar, Double)
+        myConn.Close()
+        Return CType(Math.Ceiling(theCount), Integer)
+    End Function
+
+    '所属类别的变化
+    Public Sub ItemDataBound(ByVal s As Object, ByVal e As DataGridItemEventArgs)
+        Dim btn As LinkButton
+        Dim btnID As String
+        If e.Item.ItemType <> ListItemType.Header AndAlso e.Item.ItemType <> ListItemType.Footer Then
+            btn = CType(CType(e.Item.Cells(7), TableCell).Controls(1), LinkButton)
+            btnID = btn.ClientID
+            btn.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
+        End If
+    End Sub
+
+    '删除某个文章
+    Public Sub lb_del(ByVal s As Object, ByVal e As DataGridCommandEventArgs)
+        '删除该文章所在的行
+        SqlString = "Delete from Article where articleID=@articleID"
+
+        myConn = New OleDbConnection(connStr)
+        myConn.Open()
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myCmd.Parameters.Add(New OleDbParameter("@articleID", OleDbType.Integer))
+        myCmd.Parameters.Item("@articleID").Value = CType(e.CommandArgument, Integer)
+        myCmd.ExecuteNonQuery()
+        myConn.Close()
+
+        BindData()
+    End Sub
+
+    '获取某个大类的id
+    Function getClassID(ByVal ClassTable As String, ByVal ClassIDField As String, ByVal ClassNameField As String, ByVal ClassName As String) As Integer
+        SqlString = "select " & ClassIDField & " from " & ClassTable & " where " & ClassNameField & "=@ClassName"
+        myConn = New OleDbConnection(connStr)
+        myConn.Open()
+        myCmd = New OleDbCommand(SqlString, myConn)
+        myCmd.Parameters.Add(New OleDbParameter("@ClassName", OleDbType.VarWChar))
+        myCmd.Parameters.Item("@ClassName").Value = ClassName
+        myDR = myCmd.ExecuteReader
+        myDR.Read()
+        Dim ClassID As Integer
+        ClassID = CType(myDR.Item(ClassIDField), Integer)
+        myDR.Close()
+        myConn.Close()
+        Return ClassID
+    End Function
+
+    '根据选定的大类id或小类id绑定数据
+    Public Sub classShowDetail(ByVal s As Object, ByVal e As DataGridCommandEventArgs)
+        Dim theID As Integer
+        theID = CType(e.CommandArgument, Integer)
+        Select Case CType(e.CommandName, String)
+            Case "bigclass"
+                pager.RecordCount = getPageCount("bc_id", theID)
+                '显示文章文章
+                BindDataDetail("bc_id", theID)
+
+                Me.ViewState("classID") = theID
+                Me.ViewState("currentclass") = 1
+                Me.ViewState("currentclassfield") = "bc_id"
+            Case "smallclass"
+                pager.RecordCount = getPageCount("sc_id", theID)
+                '显示文章文章
+                BindDataDetail("sc_id", theID)
+
+                Me.ViewState("classID") = theID
+                Me.ViewState("currentclass") = 2
+                Me.ViewState("currentclassfield") = "sc_id"
+        End Select
+    End Sub
+
+    '获取当前文章添加日期
+    Public Function getAddDate(ByVal myDate As DateTime, ByVal DateType As Integer) As String
+        Return CommonOperateClass.getAddDate(myDate, DateType)
+    End Function
+
+End Class
