@@ -1,4 +1,4 @@
-Imports NetClientScript.NclientScriptClass
+Imports NetClientScript.AspNetClinetScriptClass
 Imports NetComOperate.AspNetComOperateClass
 Imports System.Configuration
 Imports System.Data

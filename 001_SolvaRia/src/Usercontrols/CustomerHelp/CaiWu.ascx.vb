@@ -1,0 +1,3 @@
+Public Class CaiWu
+    Inherits System.Web.UI.UserControl
+End Class

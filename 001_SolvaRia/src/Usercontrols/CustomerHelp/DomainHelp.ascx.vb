@@ -1,0 +1,3 @@
+Public Class DomainHelp
+    Inherits System.Web.UI.UserControl
+End Class

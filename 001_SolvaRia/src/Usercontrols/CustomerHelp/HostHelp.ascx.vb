@@ -1,0 +1,3 @@
+Public Class HostHelp
+    Inherits System.Web.UI.UserControl
+End Class

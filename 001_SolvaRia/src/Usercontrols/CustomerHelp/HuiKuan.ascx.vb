@@ -1,0 +1,3 @@
+Public Class HuiKuan
+    Inherits System.Web.UI.UserControl
+End Class

@@ -1,0 +1,3 @@
+Public Class JiaGe
+    Inherits System.Web.UI.UserControl
+End Class

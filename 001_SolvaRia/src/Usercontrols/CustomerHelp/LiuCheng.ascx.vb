@@ -1,0 +1,3 @@
+Public Class LiuCheng
+    Inherits System.Web.UI.UserControl
+End Class

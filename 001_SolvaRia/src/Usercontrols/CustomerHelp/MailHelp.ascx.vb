@@ -1,0 +1,3 @@
+Public Class MailHelp
+    Inherits System.Web.UI.UserControl
+End Class

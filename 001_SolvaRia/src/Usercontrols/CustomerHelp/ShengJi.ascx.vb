@@ -1,0 +1,3 @@
+Public Class ShengJi
+    Inherits System.Web.UI.UserControl
+End Class
