@@ -18,8 +18,9 @@ Public Class SiteFixture
         Root = Path.Combine(Path.GetTempPath(), "solvaria-" & Guid.NewGuid().ToString("N"))
         CopyFolder(Path.Combine(repo, "001_SolvaRia", "src"), Root)
         File.Delete(Path.Combine(Root, "db", "db4.mdb"))
-        ' Test-only page in this copy: shows the captcha text of the caller's session.
-        File.WriteAllText(Path.Combine(Root, "vnum.aspx"), "<%@ Page Language=""vb"" %><%= Session(""VNum"") %>")
+        ' Test-only page in this copy, in the open images folder: shows the captcha text of the
+        ' caller's session.
+        File.WriteAllText(Path.Combine(Root, "images", "vnum.aspx"), "<%@ Page Language=""vb"" %><%= Session(""VNum"") %>")
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
@@ -55,6 +56,12 @@ Public Class SiteFixture
             p.WaitForExit()
             Return output.Trim()
         End Using
+    End Function
+
+    ' Adds a front-site user with the password stored as the site stores it; returns the UserID.
+    Public Function AddUser(ByVal name As String, ByVal password As String) As String
+        Dim hash As String = Convert.ToHexString(System.Security.Cryptography.MD5.HashData(Text.Encoding.UTF8.GetBytes(password)))
+        Return Sql(String.Format("insert into [User] (UserName,UserPassword,UserDateAdd) values ('{0}','{1}','2020-01-01 00:00:00'); select last_insert_rowid();", name, hash))
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -103,6 +110,11 @@ Public Class WebClient
     Public Sub AdminLogin(Optional ByVal name As String = "admin", Optional ByVal password As String = "admin")
         Dim page As String = GetPage("Admin_login.aspx")
         http.GetByteArrayAsync(site.BaseUrl & "code.aspx").GetAwaiter().GetResult()
-        Post("Admin_login.aspx", page, "txt_username", name, "txt_password", password, "txt_yzm", GetPage("vnum.aspx"), "Button1", "登录")
+        Post("Admin_login.aspx", page, "txt_username", name, "txt_password", password, "txt_yzm", GetPage("images/vnum.aspx"), "Button1", "登录")
     End Sub
+
+    ' Signs in on the home page's login panel; returns the page it answers.
+    Public Function UserLogin(ByVal name As String, ByVal password As String) As String
+        Return Post("Default.aspx", GetPage("Default.aspx"), "User_Login_Panel1$txt_username", name, "User_Login_Panel1$txt_password", password, "User_Login_Panel1$img_login.x", "1", "User_Login_Panel1$img_login.y", "1")
+    End Function
 End Class

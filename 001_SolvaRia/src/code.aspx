@@ -1,0 +1,1 @@
+<%@ Page Language="vb" AutoEventWireup="false" Codebehind="code.aspx.vb" Inherits="SolvaRia.codeGif" %>
