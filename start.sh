@@ -19,6 +19,7 @@ error_log $run/error.log;
 events {}
 http {
   access_log off;
+  charset utf-8;
   client_body_temp_path $run;
   fastcgi_temp_path $run;
   include /etc/nginx/mime.types;
