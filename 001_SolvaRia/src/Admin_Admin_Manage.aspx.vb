@@ -98,7 +98,7 @@ Public Class Admin_Admin_Manage
     End Sub
 
     Sub lb_del(ByVal s As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs)
-        SqlString = "Delete from [User] where UserID=@UserID"
+        SqlString = "Delete from [Admin] where Aid=@UserID"
         myConn = New OleDbConnection(connStr)
         myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)

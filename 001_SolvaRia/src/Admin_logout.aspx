@@ -1,0 +1,1 @@
+<%@ Page Language="vb" AutoEventWireup="false" Codebehind="Admin_logout.aspx.vb" Inherits="SolvaRia.Admin_logout" %>
