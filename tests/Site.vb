@@ -95,6 +95,20 @@ Public Class WebClient
     ' fields (a button's name and text, "name.x"/"name.y" for an image button, or __EVENTTARGET
     ' for a link button or pager link).
     Public Function Post(ByVal url As String, ByVal page As String, ParamArray fields As String()) As String
+        Return Send(url, New FormUrlEncodedContent(FormOf(page, fields)))
+    End Function
+
+    ' Posts the form as multipart/form-data with one file in the file input fileField.
+    Public Function PostFile(ByVal url As String, ByVal page As String, ByVal fileField As String, ByVal fileName As String, ByVal content As Byte(), ParamArray fields As String()) As String
+        Dim form As New MultipartFormDataContent()
+        For Each field As KeyValuePair(Of String, String) In FormOf(page, fields)
+            form.Add(New StringContent(field.Value), field.Key)
+        Next
+        form.Add(New ByteArrayContent(content), fileField, fileName)
+        Return Send(url, form)
+    End Function
+
+    Private Shared Function FormOf(ByVal page As String, ByVal fields As String()) As Dictionary(Of String, String)
         Dim form As New Dictionary(Of String, String)
         For Each input As Match In Regex.Matches(page, "<input type=""hidden"" name=""([^""]*)"" id=""[^""]*"" value=""([^""]*)""")
             form(input.Groups(1).Value) = WebUtility.HtmlDecode(input.Groups(2).Value)
@@ -102,7 +116,11 @@ Public Class WebClient
         For i As Integer = 0 To fields.Length - 1 Step 2
             form(fields(i)) = fields(i + 1)
         Next
-        Dim response As HttpResponseMessage = http.PostAsync(site.BaseUrl & url, New FormUrlEncodedContent(form)).GetAwaiter().GetResult()
+        Return form
+    End Function
+
+    Private Function Send(ByVal url As String, ByVal content As HttpContent) As String
+        Dim response As HttpResponseMessage = http.PostAsync(site.BaseUrl & url, content).GetAwaiter().GetResult()
         Return response.Content.ReadAsStringAsync().GetAwaiter().GetResult()
     End Function
 

@@ -55,7 +55,7 @@ Public Class Admin_Product_Add
             ' The dialog receives this window as its argument. If it returns an object, its
             ' filename field fills the picture box. A null return, when the dialog is closed,
             ' leaves the box unchanged.
-            sScript = sScript & "var str=window.showModalDialog('Upload_Dialog.aspx?rif=Images&cif=Images',window,'dialogWidth:460px; dialogHeight:330px;help:0;status:0;resizeable:1;')" & vbCrLf
+            sScript = sScript & "var str=window.showModalDialog('Upload_Dialog.aspx?rif=images&cif=images',window,'dialogWidth:460px; dialogHeight:330px;help:0;status:0;resizeable:1;')" & vbCrLf
             sScript = sScript & "if(str!=null)  document.Form1.txt_Pro_Pic.value=str['filename']" & vbCrLf
             sScript = sScript & "}" & vbCrLf
             sScript = sScript & "</script>" & vbCrLf

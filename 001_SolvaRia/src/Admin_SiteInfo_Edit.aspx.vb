@@ -52,7 +52,7 @@ Public Class Admin_SiteInfo_Edit
 
             str += "function OpenWin(){" & vbCrLf
             str += "var str=window.showModalDialog('Upload_Dialog.aspx?rif=images&cif=images',window,'dialogWidth:460px; dialogHeight:330px;help:0;status:0;resizeable:1;')" & vbCrLf
-            str += "if(str!=null)  document.Form1.txt_uploadIMG.value=str['filename']" & vbCrLf
+            str += "if(str!=null)  document.Form1.txt_site_pic.value=str['filename']" & vbCrLf
             str += "}" & vbCrLf
             str += "<" & "/script>" & vbCrLf
             Me.RegisterClientScriptBlock("clientScript", str)

@@ -79,10 +79,10 @@ Public Class Admin_manage_article
         Else
             If ArticleSearcher.SelectedClassValue = -1 Then
                 'add_date不能重复？否则的话不起作用.
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,bc_name,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 order by add_date DESC)) and title like @word2 order by add_date DESC "
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 order by add_date DESC)) and title like @word2 order by add_date DESC "
             Else
                 'add_date不能重复？否则的话不起作用.
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,bc_name,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 and bc_id=" & CType(SearchID, String) & " order by add_date DESC)) and title like @word2 and article.bc_id =" & CType(SearchID, String) & " order by add_date DESC "
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 and bc_id=" & CType(SearchID, String) & " order by add_date DESC)) and title like @word2 and article.bc_id =" & CType(SearchID, String) & " order by add_date DESC "
             End If
             WordCount = 2
         End If

@@ -1,0 +1,1 @@
+<%@ Page Language="vb" AutoEventWireup="false" Codebehind="DropChild.aspx.vb" Inherits="SolvaRia.DropChild" %>
