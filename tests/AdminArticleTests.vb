@@ -12,12 +12,6 @@ Public Class AdminArticleTests
         Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
-    Private Function Admin() As WebClient
-        Dim client As New WebClient(site)
-        client.AdminLogin()
-        Return client
-    End Function
-
     Private Function AddBigClass(ByVal name As String) As String
         Return site.Sql(String.Format("insert into BigClass (bc_name,bc_order) values ('{0}',1); select last_insert_rowid();", name))
     End Function
@@ -48,7 +42,7 @@ Public Class AdminArticleTests
     <Fact>
     Public Sub AddingABigClassGivesItTheNextOrderNumber()
         Dim name As String = Unique("AT大类")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim count As Integer = CInt(site.Sql("select count(*) from BigClass"))
         Dim page As String = client.Post("Admin_manage_class.aspx", client.GetPage("Admin_manage_class.aspx"), "txt_bigclass", name, "Button2", "添加")
         Assert.Contains(">" & name & "<", page)
@@ -59,7 +53,7 @@ Public Class AdminArticleTests
     Public Sub AnEmptyOrExistingBigClassNameIsRefused()
         Dim name As String = Unique("AT重名")
         AddBigClass(name)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim count As String = site.Sql("select count(*) from BigClass")
         Dim page As String = client.GetPage("Admin_manage_class.aspx")
         Assert.Contains("类别名称不能为空", client.Post("Admin_manage_class.aspx", page, "txt_bigclass", "", "Button2", "添加"))
@@ -72,7 +66,7 @@ Public Class AdminArticleTests
         Dim name As String = Unique("AT旧名")
         Dim newName As String = Unique("AT新名")
         Dim id As String = AddBigClass(name)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_manage_class.aspx")
         page = client.Post("Admin_manage_class.aspx", page, "__EVENTTARGET", Target(page, name, "编辑"))
         Dim nameBox As String = Regex.Match(page, "name=""([^""]+BigClassName)""").Groups(1).Value
@@ -87,7 +81,7 @@ Public Class AdminArticleTests
         Dim bigA As String = Unique("AT甲"), bigB As String = Unique("AT乙"), small As String = Unique("AT小")
         Dim idA As String = AddBigClass(bigA)
         AddBigClass(bigB)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_manage_class.aspx")
         page = client.Post("Admin_manage_class.aspx", page, "__EVENTTARGET", Target(page, bigA, "小类"))
         page = client.Post("Admin_manage_class.aspx", page, "txt_smallclass", small, "Button1", "添加")
@@ -101,7 +95,7 @@ Public Class AdminArticleTests
         Dim big As String = Unique("AT删大"), small As String = Unique("AT删小")
         Dim id As String = AddBigClass(big)
         AddSmallClass(small, id, 1)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_manage_class.aspx")
         page = client.Post("Admin_manage_class.aspx", page, "__EVENTTARGET", Target(page, big, "小类"))
         page = client.Post("Admin_manage_class.aspx", page, "__EVENTTARGET", Target(page, small, "删除"))
@@ -117,7 +111,7 @@ Public Class AdminArticleTests
         Dim second As String = AddSmallClass("AT甲二", idA, 2)
         Dim first As String = AddSmallClass("AT甲一", idA, 1)
         Dim other As String = AddSmallClass("AT乙一", idB, 1)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim xml As XDocument = XDocument.Parse(client.GetPage("DropChild.aspx?ClassID=" & idA))
         Assert.Equal({"AT甲一", "AT甲二"}, xml.Root.Elements("Table").Select(Function(t) t.Element("sc_name").Value))
         Assert.Equal({first, second}, xml.Root.Elements("Table").Select(Function(t) t.Element("sc_id").Value))
@@ -132,7 +126,7 @@ Public Class AdminArticleTests
         Dim bigId As String = AddBigClass(big)
         AddSmallClass(Unique("AT添小"), bigId, 1)
         Dim smallId As String = AddSmallClass(small, bigId, 2)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Article_Add.aspx")
         Assert.Contains("添加成功", client.Post("Admin_Article_Add.aspx", page, "ddl_bigclass", bigId, "ddl_smallclass", smallId, "txt_title", title, "txt_author", "张三",
                                                     "txt_keyword", "关键", "txt_from", "本站", "txt_uploadIMG", "images/a.gif", "ftb1", "正文", "Button1", "保存"))
@@ -151,7 +145,7 @@ Public Class AdminArticleTests
         AddArticle(word & "一", bigId, s1, 1)
         AddArticle(word & "二", bigId, s2, 2)
         AddArticle(word & "三", otherId, AddSmallClass(Unique("AT筛他小"), otherId, 1), 3)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = Search(client, word, "-1")
         Assert.Equal({word & "三", word & "二", word & "一"}, Titles(page))
         Dim byBig As String = client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", Target(page, word & "一", big))
@@ -166,7 +160,7 @@ Public Class AdminArticleTests
         Dim bigA As String = AddBigClass(Unique("AT搜甲")), bigB As String = AddBigClass(Unique("AT搜乙"))
         AddArticle("前" & word & "后", bigA, AddSmallClass(Unique("AT搜小"), bigA, 1), 1)
         AddArticle(word, bigB, AddSmallClass(Unique("AT搜小"), bigB, 1), 2)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Assert.Equal({word, "前" & word & "后"}, Titles(Search(client, word, "-1")))
         Assert.Equal({"前" & word & "后"}, Titles(Search(client, word, bigA)))
     End Sub
@@ -182,7 +176,7 @@ Public Class AdminArticleTests
         Next
         Dim otherId As String = AddBigClass(Unique("AT分页他"))
         AddArticle(word & "他", otherId, AddSmallClass(Unique("AT分页他小"), otherId, 1), 20)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = Search(client, word, "-1")
         page = client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", Target(page, word & "12", big))
         Assert.Equal(10, Titles(page).Length)
@@ -198,7 +192,7 @@ Public Class AdminArticleTests
         Dim title As String = Unique("AT删文")
         Dim bigId As String = AddBigClass(Unique("AT删文类"))
         Dim id As String = AddArticle(title, bigId, AddSmallClass(Unique("AT删文小"), bigId, 1), 1)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = Search(client, title, "-1")
         page = client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", Target(page, title, "删除"))
         Assert.DoesNotContain(">" & title & "<", page)
@@ -211,7 +205,7 @@ Public Class AdminArticleTests
         Dim bigA As String = AddBigClass(Unique("AT改甲")), bigB As String = AddBigClass(Unique("AT改乙"))
         Dim id As String = AddArticle(title, bigA, AddSmallClass(Unique("AT改小"), bigA, 1), 1)
         Dim smallB As String = AddSmallClass(Unique("AT改小"), bigB, 1)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Article_Edit.aspx?articleID=" & id)
         Assert.Contains("value=""" & title & """", page)
         Assert.Matches("<option selected=""selected"" value=""" & bigA & """>", page)

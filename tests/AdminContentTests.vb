@@ -10,12 +10,6 @@ Public Class AdminContentTests
         Me.site = site
     End Sub
 
-    Private Function Admin() As WebClient
-        Dim client As New WebClient(site)
-        client.AdminLogin()
-        Return client
-    End Function
-
     ' Seeds a row dated now (so it is on the first page of its list) and returns its id.
     Private Function Seed(ByVal table As String, ByVal columns As String, ByVal values As String, Optional ByVal added As String = Nothing) As String
         If added Is Nothing Then added = Now.ToString("yyyy-MM-dd HH:mm:ss")
@@ -32,7 +26,7 @@ Public Class AdminContentTests
 
     <Fact>
     Public Sub AddedUserIsListed()
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim answer As String = client.Post("Admin_User_Add.aspx", client.GetPage("Admin_User_Add.aspx"), "txt_username", "h6Added", "txt_password", "pw", "txt_passwordcon", "pw", "txt_email", "h6@x.cn", "ddl_sex", "女", "ddl_city", "北京市", "Button1", "添加")
         Assert.Contains("添加成功", answer)
         Assert.Contains("<td>h6Added</td><td>h6@x.cn</td>", client.GetPage("Admin_User_Manage.aspx"))
@@ -42,7 +36,7 @@ Public Class AdminContentTests
     <Fact>
     Public Sub AddingATakenUserNameIsRefused()
         site.AddUser("h6Taken", "pw")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim answer As String = client.Post("Admin_User_Add.aspx", client.GetPage("Admin_User_Add.aspx"), "txt_username", "h6Taken", "txt_password", "pw", "txt_passwordcon", "pw", "Button1", "添加")
         Assert.Contains("此用户名已经被是使用", answer)
         Assert.Equal("1", site.Sql("select count(*) from [User] where UserName='h6Taken'"))
@@ -51,7 +45,7 @@ Public Class AdminContentTests
     <Fact>
     Public Sub EditedUserKeepsTheChange()
         Dim id As String = Seed("[User]", "UserName,UserEmail,UserSex,UserCity,UserDateAdd", "'h6Edit','old@x.cn','男','上海市'")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_User_Edit.aspx?UserID=" & id
         Assert.Contains("更新成功", client.Post(url, client.GetPage(url), "txt_username", "h6Edit", "txt_email", "new@x.cn", "ddl_sex", "男", "ddl_city", "广东省", "Button1", "更新"))
         Dim page As String = client.GetPage(url)
@@ -62,13 +56,13 @@ Public Class AdminContentTests
     <Fact>
     Public Sub DeletedUserIsGone()
         Dim id As String = Seed("[User]", "UserName,UserDateAdd", "'h6Delete'")
-        Assert.DoesNotContain("h6Delete", DeleteRow(Admin(), "Admin_User_Manage.aspx", id, "h6Delete"))
+        Assert.DoesNotContain("h6Delete", DeleteRow(site.Admin(), "Admin_User_Manage.aspx", id, "h6Delete"))
         Assert.Equal("0", site.Sql("select count(*) from [User] where UserName='h6Delete'"))
     End Sub
 
     <Fact>
     Public Sub AddedNoticeShowsOnTheHomePage()
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim answer As String = client.Post("Admin_Note_Add.aspx", client.GetPage("Admin_Note_Add.aspx"), "txt_note_title", "h6Notice", "txt_note_content", "h6 text", "Button1", "添加")
         Assert.Contains("添加成功", answer)
         Assert.Contains("h6Notice", client.GetPage("Default.aspx"))
@@ -78,7 +72,7 @@ Public Class AdminContentTests
     Public Sub EditedNoticeMovesAboveNewerOnes()
         Dim id As String = Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", "'h6Old','text'", "2001-01-01 00:00:00")
         Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", "'h6Recent','text'", Now.AddMinutes(-1).ToString("yyyy-MM-dd HH:mm:ss"))
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_Note_Edit.aspx?Note_ID=" & id
         Assert.Contains("更新成功", client.Post(url, client.GetPage(url), "txt_note_title", "h6Edited", "txt_note_content", "new text", "Button1", "更新"))
         Dim list As String = client.GetPage("Admin_Note_Manage.aspx")
@@ -92,7 +86,7 @@ Public Class AdminContentTests
             Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", String.Format("'h6Page{0:00}','text'", i), String.Format("2099-01-{0:00} 00:00:00", i))
         Next
         Try
-            Dim client As WebClient = Admin()
+            Dim client As WebClient = site.Admin()
             Dim first As String = client.GetPage("Admin_Note_Manage.aspx")
             Assert.Contains("h6Page02", first)
             Assert.DoesNotContain("h6Page01", first)
@@ -106,7 +100,7 @@ Public Class AdminContentTests
 
     <Fact>
     Public Sub AddedSiteIsListedAndShowsOnTheHomePage()
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim answer As String = client.Post("Admin_SiteInfo_Add.aspx", client.GetPage("Admin_SiteInfo_Add.aspx"), "txt_site_name", "h6Site", "txt_site_url", "http://h6.example", "txt_site_pic", "images/h6.gif", "txt_site_intro", "h6 intro", "Button1", "添加")
         Assert.Contains("添加成功", answer)
         Assert.Contains("h6Site", client.GetPage("Admin_SiteInfo_Manage.aspx"))
@@ -117,7 +111,7 @@ Public Class AdminContentTests
     <Fact>
     Public Sub EditedSiteKeepsTheChange()
         Dim id As String = Seed("SiteExample", "Site_Name,Site_Url,Site_Picture,Site_Intro,Site_Add_Date", "'h6SiteEdit','http://old.example','images/old.gif','intro'")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_SiteInfo_Edit.aspx?Site_ID=" & id
         Assert.Contains("value=""images/old.gif""", client.GetPage(url))
         Assert.Contains("更新成功", client.Post(url, client.GetPage(url), "txt_site_name", "h6SiteEdited", "txt_site_url", "http://new.example", "txt_site_pic", "images/new.gif", "txt_site_intro", "intro", "Button1", "更新"))
@@ -127,13 +121,13 @@ Public Class AdminContentTests
     <Fact>
     Public Sub DeletedSiteIsGone()
         Dim id As String = Seed("SiteExample", "Site_Name,Site_Add_Date", "'h6SiteDelete'")
-        Assert.DoesNotContain("h6SiteDelete", DeleteRow(Admin(), "Admin_SiteInfo_Manage.aspx", id, "h6SiteDelete"))
+        Assert.DoesNotContain("h6SiteDelete", DeleteRow(site.Admin(), "Admin_SiteInfo_Manage.aspx", id, "h6SiteDelete"))
         Assert.Equal("0", site.Sql("select count(*) from SiteExample where Site_ID=" & id))
     End Sub
 
     <Fact>
     Public Sub UploadDialogSavesThePostedFileAndNamesIt()
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim url As String = "Upload_Dialog.aspx?rif=images&cif=images"
         Dim page As String = client.GetPage(url)
         Dim answer As String = client.PostFile(url, page, "file1", "h6upload.gif", Text.Encoding.ASCII.GetBytes("GIF89a"), "Button1", "上传")

@@ -7,12 +7,6 @@ Public Class AdminProductTests
         Me.site = site
     End Sub
 
-    Private Function Admin() As WebClient
-        Dim client As New WebClient(site)
-        client.AdminLogin()
-        Return client
-    End Function
-
     ' The postback target of the grid control named control in the first row after rowText.
     Private Shared Function Target(ByVal page As String, ByVal rowText As String, ByVal control As String) As String
         Return Regex.Match(page.Substring(page.IndexOf(rowText)), "myDG1\$ctl\d+\$" & control).Value
@@ -34,7 +28,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub AddedCategoryTakesTheNextOrderNumber()
         Dim count As Integer = CInt(site.Sql("select count(*) from ProductCategory"))
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.Post("Admin_Product_Category.aspx", client.GetPage("Admin_Product_Category.aspx"), "txt_bigclass", "h8cat-new", "Button2", "添加")
         Assert.Contains("h8cat-new", page)
         Assert.Equal((count + 1).ToString(), site.Sql("select ProductCategoryOrder from ProductCategory where ProductCategoryName='h8cat-new'"))
@@ -43,7 +37,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub DuplicateOrEmptyCategoryNameIsRefused()
         SeedCategory("h8cat-dup")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Product_Category.aspx")
         Assert.Contains("名称已经存在", client.Post("Admin_Product_Category.aspx", page, "txt_bigclass", "h8cat-dup", "Button2", "添加"))
         Assert.Contains("类别名称不能为空", client.Post("Admin_Product_Category.aspx", page, "txt_bigclass", "", "Button2", "添加"))
@@ -53,7 +47,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub EditedCategoryIsSaved()
         Dim id As String = SeedCategory("h8cat-edit")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Product_Category.aspx")
         page = client.Post("Admin_Product_Category.aspx", page, "__EVENTTARGET", Target(page, "h8cat-edit", "ctl00"))
         Dim row As String = Regex.Match(page, "name=""(myDG1\$ctl\d+\$)BigClassName""").Groups(1).Value
@@ -65,7 +59,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub DeletedCategoryLeavesTheList()
         SeedCategory("h8cat-del")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Product_Category.aspx")
         page = client.Post("Admin_Product_Category.aspx", page, "__EVENTTARGET", Target(page, "h8cat-del", "lb_del"))
         Assert.DoesNotContain("h8cat-del", page)
@@ -75,7 +69,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub AddedProductIsSavedInItsCategory()
         Dim id As String = SeedCategory("h8cat-add")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Product_Add.aspx?ProductCategoryID=" & id)
         Assert.Contains("selected=""selected"" value=""" & id & """", page)
         Assert.Contains("添加成功", client.Post("Admin_Product_Add.aspx?ProductCategoryID=" & id, page, "DDL_Category", id, "txt_Pro_Name", "h8prod-add", "txt_Pro_P", "120", "txt_Pro_VP", "99.5", "txt_Pro_Num", "H8", "txt_Pro_Intro", "intro", "txt_Pro_Pic", "p.jpg", "Button1", "保存"))
@@ -89,7 +83,7 @@ Public Class AdminProductTests
             SeedProduct(String.Format("h8f{0:00}", i), id, String.Format("2090-01-{0:00} 08:00:00", i))
         Next
         SeedProduct("h8f-other", SeedCategory("h8cat-other"), "2090-02-01 08:00:00")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Product_Manage.aspx")
         Assert.Contains("h8f-other", page)
         page = client.Post("Admin_Product_Manage.aspx", page, "__EVENTTARGET", Target(page, "h8f11", "lb_class"))
@@ -106,7 +100,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub DeletedProductLeavesTheList()
         SeedProduct("h8prod-del", SeedCategory("h8cat-pdel"), "2091-01-01 08:00:00")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Product_Manage.aspx")
         page = client.Post("Admin_Product_Manage.aspx", page, "__EVENTTARGET", Target(page, "h8prod-del", "lb_del"))
         Assert.DoesNotContain("h8prod-del", page)
@@ -118,7 +112,7 @@ Public Class AdminProductTests
         Dim cat As String = SeedCategory("h8cat-pedit")
         Dim id As String = SeedProduct("h8prod-edit", cat, "2020-03-03 08:00:00")
         Dim url As String = "Admin_Product_Edit.aspx?ProductID=" & id
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage(url)
         Assert.Contains("value=""h8prod-edit""", page)
         client.Post(url, page, "DDL_Category", cat, "txt_Pro_Name", "h8prod-edited", "txt_Pro_P", "100", "txt_Pro_VP", "70", "txt_Pro_Num", "N1", "txt_Pro_Intro", "intro", "txt_Pro_Pic", "", "Button1", "保存")
@@ -138,7 +132,7 @@ Public Class AdminProductTests
         user.Post(url, user.GetPage(url), "txt_username", "h8person", "txt_email", "h8@x.com", "txt_qq", "1", "txt_company", "c", "txt_domain", "h8.com", "txt_tel", "555", "txt_address", "addr", "txt_remark", "r", "Button1", "提交订单")
         Dim orderNo As String = site.Sql("select ProductOrderID from ProductOrder where ProductID=" & productID)
         Assert.NotEqual("", orderNo)
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Order_Manage.aspx")
         Assert.Contains(orderNo, page)
         Assert.Contains("未处理", user.GetPage("UserViewOrder.aspx"))
@@ -153,7 +147,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub UnconfirmedOrderGoesBackToTheOpenList()
         SeedOrder("h8order-unconf", 1, "2095-01-01 08:00:00")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Order_Conformed_Manage.aspx")
         page = client.Post("Admin_Order_Conformed_Manage.aspx", page, "__EVENTTARGET", Target(page, "h8order-unconf", "lb_UnConformed"))
         Assert.DoesNotContain("h8order-unconf", page)
@@ -163,7 +157,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub OrderViewShowsItsFields()
         Dim id As String = SeedOrder("h8order-view", 0, "2020-05-06 07:08:09")
-        Dim page As String = Admin().GetPage("Admin_Order_View.aspx?OrderID=" & id)
+        Dim page As String = site.Admin().GetPage("Admin_Order_View.aspx?OrderID=" & id)
         For Each field As String() In {({"ProductOrderID", "h8order-view"}), ({"ProductName", "h8p-h8order-view"}), ({"ProductVipPrice", "80"}), ({"OrderPersonName", "h8name"}), ({"OrderPersonEmail", "h8@x.com"}), ({"OrderPersonOicq", "8808"}), ({"OrderPersonCompany", "h8company"}), ({"OrderPersonDomain", "h8.com"}), ({"OrderPersonTel", "h8tel"}), ({"OrderPersonAddress", "h8address"}), ({"OrderPersonRemark", "h8remark"})}
             Assert.Contains("id=""lbl_" & field(0) & """>" & field(1) & "<", page)
         Next
@@ -173,7 +167,7 @@ Public Class AdminProductTests
     <Fact>
     Public Sub DeletedOrderLeavesTheList()
         SeedOrder("h8order-del", 0, "2095-01-02 08:00:00")
-        Dim client As WebClient = Admin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Order_Manage.aspx")
         page = client.Post("Admin_Order_Manage.aspx", page, "__EVENTTARGET", Target(page, "h8order-del", "lb_delete"))
         Assert.DoesNotContain("h8order-del", page)

@@ -1,5 +1,3 @@
-Imports System.Security.Cryptography
-
 <Collection("Site")>
 Public Class AdminTests
     Private ReadOnly site As SiteFixture
@@ -8,29 +6,19 @@ Public Class AdminTests
         Me.site = site
     End Sub
 
-    ' Signs in as WebClient.AdminLogin does, with the captcha read from the test-only page unless
-    ' one is given; returns the page the login answers.
-    Private Function Login(ByVal client As WebClient, ByVal name As String, ByVal password As String, Optional ByVal captcha As String = Nothing) As String
-        Dim page As String = client.GetPage("Admin_login.aspx")
-        client.GetPage("code.aspx")
-        If captcha Is Nothing Then captcha = client.GetPage("images/vnum.aspx")
-        Return client.Post("Admin_login.aspx", page, "txt_username", name, "txt_password", password, "txt_yzm", captcha, "Button1", "登录")
-    End Function
-
     Private Function SignedIn(ByVal client As WebClient) As Boolean
         Return Not client.GetPage("Admin_index.aspx").Contains("txt_yzm")
     End Function
 
     ' Adds an administrator straight into the database; returns its Aid.
     Private Function SeedAdmin(ByVal name As String, ByVal password As String, Optional ByVal aid As String = "NULL") As String
-        Dim hash As String = Convert.ToHexString(MD5.HashData(Text.Encoding.UTF8.GetBytes(password)))
-        Return site.Sql(String.Format("insert into [Admin] (Aid,[Admin],[Password],Level) values ({0},'{1}','{2}',4); select last_insert_rowid();", aid, name, hash))
+        Return site.Sql(String.Format("insert into [Admin] (Aid,[Admin],[Password],Level) values ({0},'{1}','{2}',4); select last_insert_rowid();", aid, name, SiteFixture.Md5(password)))
     End Function
 
     <Fact>
     Public Sub AdminSignsInWithCaptchaAndOpensTheBackOffice()
         Dim client As New WebClient(site)
-        Assert.Contains("Admin_menu.aspx", Login(client, "admin", "admin"))
+        Assert.Contains("Admin_menu.aspx", client.AdminLogin())
         Assert.Contains("Admin_logout.aspx", client.GetPage("Admin_menu.aspx"))
         Assert.Contains("myDG1", client.GetPage("Admin_Admin_Manage.aspx"))
     End Sub
@@ -38,9 +26,9 @@ Public Class AdminTests
     <Fact>
     Public Sub LoginRefusesWrongCaptchaOrPassword()
         Dim client As New WebClient(site)
-        Assert.Contains("验证码错误", Login(client, "admin", "admin", "0-0"))
+        Assert.Contains("验证码错误", client.AdminLogin(captcha:="0-0"))
         Assert.False(SignedIn(client))
-        Dim page As String = Login(client, "admin", "wrong")
+        Dim page As String = client.AdminLogin(password:="wrong")
         Assert.Contains("用户名不存在或者密码错误", page)
         Assert.DoesNotContain("验证码错误", page)
         Assert.False(SignedIn(client))
@@ -71,7 +59,7 @@ Public Class AdminTests
         client.AdminLogin()
         Dim page As String = client.GetPage("Admin_Admin_Add.aspx")
         Assert.Contains("添加成功", client.Post("Admin_Admin_Add.aspx", page, "txt_username", "h5added", "txt_password", "pw5", "txt_passwordcon", "pw5", "Button1", "添加"))
-        Assert.Contains("Admin_menu.aspx", Login(New WebClient(site), "h5added", "pw5"))
+        Assert.Contains("Admin_menu.aspx", New WebClient(site).AdminLogin("h5added", "pw5"))
     End Sub
 
     <Fact>
@@ -93,8 +81,8 @@ Public Class AdminTests
         Dim page As String = client.GetPage(url)
         Assert.Contains("h5mod", page)
         Assert.Contains("密码修改成功", client.Post(url, page, "txt_password", "newpw", "txt_passwordcon", "newpw", "Button1", "修改"))
-        Assert.Contains("Admin_menu.aspx", Login(New WebClient(site), "h5mod", "newpw"))
-        Assert.Contains("用户名不存在或者密码错误", Login(New WebClient(site), "h5mod", "oldpw"))
+        Assert.Contains("Admin_menu.aspx", New WebClient(site).AdminLogin("h5mod", "newpw"))
+        Assert.Contains("用户名不存在或者密码错误", New WebClient(site).AdminLogin("h5mod", "oldpw"))
     End Sub
 
     <Fact>

@@ -37,8 +37,7 @@ Public Class FrontSiteTests
         Dim web As New WebClient(site)
         Dim done As String = web.Post("UserRegister.aspx", web.GetPage("UserRegister.aspx"), "txt_username", "h4new", "txt_password", "pw1", "txt_passwordcon", "pw1", "txt_email", "h4@a.cn", "ddl_sex", "女", "ddl_city", "北京市", "txt_code", "100000", "txt_tel", "12345678", "txt_address", "北京", "Button1", "注册")
         Assert.Contains("注册完成", done)
-        Dim md5 As String = Convert.ToHexString(System.Security.Cryptography.MD5.HashData(Text.Encoding.UTF8.GetBytes("pw1")))
-        Assert.Equal(md5 & "|北京市|女", site.Sql("select UserPassword||'|'||UserCity||'|'||UserSex from [User] where UserName='h4new'"))
+        Assert.Equal(SiteFixture.Md5("pw1") & "|北京市|女", site.Sql("select UserPassword||'|'||UserCity||'|'||UserSex from [User] where UserName='h4new'"))
         Assert.Contains("欢迎您，h4new", New WebClient(site).UserLogin("h4new", "pw1"))
     End Sub
 

@@ -58,10 +58,21 @@ Public Class SiteFixture
         End Using
     End Function
 
-    ' Adds a front-site user with the password stored as the site stores it; returns the UserID.
+    ' A password as the site stores it: the uppercase MD5 hex of its text.
+    Public Shared Function Md5(ByVal password As String) As String
+        Return Convert.ToHexString(System.Security.Cryptography.MD5.HashData(Text.Encoding.UTF8.GetBytes(password)))
+    End Function
+
+    ' Adds a front-site user; returns the UserID.
     Public Function AddUser(ByVal name As String, ByVal password As String) As String
-        Dim hash As String = Convert.ToHexString(System.Security.Cryptography.MD5.HashData(Text.Encoding.UTF8.GetBytes(password)))
-        Return Sql(String.Format("insert into [User] (UserName,UserPassword,UserDateAdd) values ('{0}','{1}','2020-01-01 00:00:00'); select last_insert_rowid();", name, hash))
+        Return Sql(String.Format("insert into [User] (UserName,UserPassword,UserDateAdd) values ('{0}','{1}','2020-01-01 00:00:00'); select last_insert_rowid();", name, Md5(password)))
+    End Function
+
+    ' A visitor signed in to the back office as admin.
+    Public Function Admin() As WebClient
+        Dim client As New WebClient(Me)
+        client.AdminLogin()
+        Return client
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -124,12 +135,14 @@ Public Class WebClient
         Return response.Content.ReadAsStringAsync().GetAwaiter().GetResult()
     End Function
 
-    ' Signs in to the back office, reading the captcha from the test-only page.
-    Public Sub AdminLogin(Optional ByVal name As String = "admin", Optional ByVal password As String = "admin")
+    ' Signs in to the back office, reading the captcha from the test-only page unless one is given;
+    ' returns the answer.
+    Public Function AdminLogin(Optional ByVal name As String = "admin", Optional ByVal password As String = "admin", Optional ByVal captcha As String = Nothing) As String
         Dim page As String = GetPage("Admin_login.aspx")
-        http.GetByteArrayAsync(site.BaseUrl & "code.aspx").GetAwaiter().GetResult()
-        Post("Admin_login.aspx", page, "txt_username", name, "txt_password", password, "txt_yzm", GetPage("images/vnum.aspx"), "Button1", "登录")
-    End Sub
+        GetPage("code.aspx")
+        If captcha Is Nothing Then captcha = GetPage("images/vnum.aspx")
+        Return Post("Admin_login.aspx", page, "txt_username", name, "txt_password", password, "txt_yzm", captcha, "Button1", "登录")
+    End Function
 
     ' Signs in on the home page's login panel; returns the page it answers.
     Public Function UserLogin(ByVal name As String, ByVal password As String) As String

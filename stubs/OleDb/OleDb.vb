@@ -96,39 +96,34 @@ Namespace Global.System.Data.OleDb
             Me.Connection = connection
         End Sub
 
-        Private Function ToSqlite() As SqliteCommand
+        ' Runs work on the SQLite form of this command; a failing statement throws OleDbException.
+        Private Function Run(Of T)(ByVal work As Func(Of SqliteCommand, T)) As T
             Dim count As Integer
             Dim command As New SqliteCommand(JetSql.Translate(_sql, count), Connection.Sqlite)
             For i As Integer = 0 To Math.Min(count, Parameters.Count) - 1
                 command.Parameters.AddWithValue("@p" & i, JetSql.ToStored(Parameters(i).Value))
             Next
-            Return command
+            Try
+                Return work(command)
+            Catch ex As SqliteException
+                Throw New OleDbException(ex.Message, ex)
+            End Try
         End Function
 
         Public Function ExecuteReader() As OleDbDataReader
-            Try
-                Using reader As SqliteDataReader = ToSqlite().ExecuteReader()
-                    Return New OleDbDataReader(reader)
-                End Using
-            Catch ex As SqliteException
-                Throw New OleDbException(ex.Message, ex)
-            End Try
+            Return Run(Function(command)
+                           Using reader As SqliteDataReader = command.ExecuteReader()
+                               Return New OleDbDataReader(reader)
+                           End Using
+                       End Function)
         End Function
 
         Public Function ExecuteScalar() As Object
-            Try
-                Return ToSqlite().ExecuteScalar()
-            Catch ex As SqliteException
-                Throw New OleDbException(ex.Message, ex)
-            End Try
+            Return Run(Function(command) command.ExecuteScalar())
         End Function
 
         Public Function ExecuteNonQuery() As Integer
-            Try
-                Return ToSqlite().ExecuteNonQuery()
-            Catch ex As SqliteException
-                Throw New OleDbException(ex.Message, ex)
-            End Try
+            Return Run(Function(command) command.ExecuteNonQuery())
         End Function
     End Class
 
