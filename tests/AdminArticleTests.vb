@@ -180,7 +180,10 @@ Public Class AdminArticleTests
         Dim page As String = Search(client, word, "-1")
         page = client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", Target(page, word & "12", big))
         Assert.Equal(10, Titles(page).Length)
-        Assert.Equal({word & "02", word & "01"}, Titles(client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", "pager", "__EVENTARGUMENT", "2")))
+        page = client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", "pager", "__EVENTARGUMENT", "2")
+        Assert.Equal({word & "02", word & "01"}, Titles(page))
+        ' A new search from page 2 that finds one page shows that page.
+        Assert.Equal({word & "他"}, Titles(client.Post("Admin_Article_Manage.aspx", page, "ArticleSearcher$txt_title", word & "他", "ArticleSearcher$ddl_bigclass", "-1", "ArticleSearcher$btn_search", "搜索")))
         page = Search(client, word, bigId)
         Assert.Equal(word & "12", Titles(page)(0))
         Assert.Equal({word & "02", word & "01"}, Titles(client.Post("Admin_Article_Manage.aspx", page, "__EVENTTARGET", "pager", "__EVENTARGUMENT", "2",

@@ -108,6 +108,7 @@ Public Class FrontSiteTests
         Dim page1 As String = web.GetPage("UserViewOrder.aspx")
         Assert.Contains("H4Listed", page1)
         Assert.Contains("已处理", page1)
+        Assert.Contains(">" & DateDiff(DateInterval.Day, #3/12/2021 8:00:00 AM#, Now) & "天前<", page1)
         Assert.True(page1.IndexOf("H4NO12") < page1.IndexOf("H4NO03"))
         Assert.DoesNotContain("H4NO02", page1)
         Assert.DoesNotContain("H4NOX", page1)

@@ -53,7 +53,8 @@ Public Class AspNetPager
 
     Public Property CurrentPageIndex() As Integer
         Get
-            Return CInt(GetValue("CurrentPageIndex", 1))
+            ' Never past the last page: a new filter may leave fewer pages than the index kept.
+            Return Math.Max(1, Math.Min(CInt(GetValue("CurrentPageIndex", 1)), PageCount))
         End Get
         Set(ByVal value As Integer)
             ViewState("CurrentPageIndex") = value
