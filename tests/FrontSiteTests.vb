@@ -125,6 +125,14 @@ Public Class FrontSiteTests
         Assert.Contains("example.com</font>已经被注册", page)
         Assert.Contains("example.cn</font>还未被注册", page)
         Assert.DoesNotContain("example.net", page)
+        ' A suffix with no WHOIS server in the database is reported as such.
+        site.Sql("delete from Whois where Suffix='.biz'")
+        Try
+            page = web.Post("Default.aspx", web.GetPage("Default.aspx"), "User_Domain_Search1$txt_domain", "example", "User_Domain_Search1$chklist$6", ".biz", "User_Domain_Search1$ibtn_Search.x", "1", "User_Domain_Search1$ibtn_Search.y", "1")
+            Assert.Contains("无法定位你需要查询域名的WHOIS服务器", page)
+        Finally
+            site.Sql("insert into Whois (Suffix,Server) values ('.biz','localhost')")
+        End Try
     End Sub
 
     <Fact>
