@@ -46,8 +46,7 @@ Public Class AdminTests
 
     <Fact>
     Public Sub LogoutClosesTheBackOfficeAgain()
-        Dim client As New WebClient(site)
-        client.AdminLogin()
+        Dim client As WebClient = site.Admin()
         Assert.True(SignedIn(client))
         Assert.Contains("txt_yzm", client.GetPage("Admin_logout.aspx"))
         Assert.Contains("txt_yzm", client.GetPage("Admin_Admin_Manage.aspx"))
@@ -55,8 +54,7 @@ Public Class AdminTests
 
     <Fact>
     Public Sub AddedAdministratorCanSignIn()
-        Dim client As New WebClient(site)
-        client.AdminLogin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Admin_Add.aspx")
         Assert.Contains("添加成功", client.Post("Admin_Admin_Add.aspx", page, "txt_username", "h5added", "txt_password", "pw5", "txt_passwordcon", "pw5", "Button1", "添加"))
         Assert.Contains("Admin_menu.aspx", New WebClient(site).AdminLogin("h5added", "pw5"))
@@ -65,8 +63,7 @@ Public Class AdminTests
     <Fact>
     Public Sub DuplicateAdministratorNameIsRefused()
         SeedAdmin("h5dup", "pw")
-        Dim client As New WebClient(site)
-        client.AdminLogin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Admin_Add.aspx")
         Assert.Contains("此用户名已经被是使用", client.Post("Admin_Admin_Add.aspx", page, "txt_username", "h5dup", "txt_password", "other", "txt_passwordcon", "other", "Button1", "添加"))
         Assert.Equal("1", site.Sql("select count(*) from [Admin] where [Admin]='h5dup'"))
@@ -75,8 +72,7 @@ Public Class AdminTests
     <Fact>
     Public Sub ChangedPasswordWorksAndOldOneNoLonger()
         Dim aid As String = SeedAdmin("h5mod", "oldpw")
-        Dim client As New WebClient(site)
-        client.AdminLogin()
+        Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_Admin_Modify.aspx?AID=" & aid
         Dim page As String = client.GetPage(url)
         Assert.Contains("h5mod", page)
@@ -91,8 +87,7 @@ Public Class AdminTests
         Dim id As String = site.Sql("select max(ifnull((select max(Aid) from [Admin]),0), ifnull((select max(UserID) from [User]),0)) + 1")
         SeedAdmin("h5del", "pw", id)
         site.Sql(String.Format("insert into [User] (UserID,UserName,UserDateAdd) values ({0},'h5deluser','2020-01-01 00:00:00')", id))
-        Dim client As New WebClient(site)
-        client.AdminLogin()
+        Dim client As WebClient = site.Admin()
         Dim page As String = client.GetPage("Admin_Admin_Manage.aspx")
         Dim target As String = Regex.Match(page, "<td>" & id & "</td><td>h5del</td>.*?__doPostBack\(&#39;([^&]*)&#39;", RegexOptions.Singleline).Groups(1).Value
         page = client.Post("Admin_Admin_Manage.aspx", page, "__EVENTTARGET", target, "__EVENTARGUMENT", "")
