@@ -25,6 +25,7 @@ Public Class FrontSiteTests
         Dim home As String = web.GetPage("Default.aspx")
         Assert.Contains("href='http://h4.example/'", home)
         Assert.Contains("H4Intro", home)
+        Assert.DoesNotContain("UserViewOrder.aspx", home)
         Assert.Contains("UserViewMessage.aspx?Note_ID=" & noteId & "'>H4Notice</a>", home)
         Dim notice As String = web.GetPage("UserViewMessage.aspx?Note_ID=" & noteId)
         Assert.Contains(">H4Notice</span>", notice)
