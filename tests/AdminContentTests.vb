@@ -16,14 +16,6 @@ Public Class AdminContentTests
         Return site.Sql(String.Format("insert into {0} ({1}) values ({2},'{3}'); select last_insert_rowid();", table, columns, values, added))
     End Function
 
-    ' Clicks the delete link of the grid row that starts with the given id and name cells.
-    Private Function DeleteRow(ByVal client As WebClient, ByVal url As String, ByVal id As String, ByVal name As String) As String
-        Dim page As String = client.GetPage(url)
-        Dim link As Match = Regex.Match(page, "<td>" & id & "</td><td>" & name & "</td>.*?__doPostBack\(&#39;([^&]+)&#39;", RegexOptions.Singleline)
-        Assert.True(link.Success)
-        Return client.Post(url, page, "__EVENTTARGET", link.Groups(1).Value)
-    End Function
-
     <Fact>
     Public Sub AddedUserIsListed()
         Dim client As WebClient = site.Admin()
@@ -56,7 +48,7 @@ Public Class AdminContentTests
     <Fact>
     Public Sub DeletedUserIsGone()
         Dim id As String = Seed("[User]", "UserName,UserDateAdd", "'h6Delete'")
-        Assert.DoesNotContain("h6Delete", DeleteRow(site.Admin(), "Admin_User_Manage.aspx", id, "h6Delete"))
+        Assert.DoesNotContain("h6Delete", site.Admin().DeleteRow("Admin_User_Manage.aspx", id, "h6Delete"))
         Assert.Equal("0", site.Sql("select count(*) from [User] where UserName='h6Delete'"))
     End Sub
 
@@ -121,7 +113,7 @@ Public Class AdminContentTests
     <Fact>
     Public Sub DeletedSiteIsGone()
         Dim id As String = Seed("SiteExample", "Site_Name,Site_Add_Date", "'h6SiteDelete'")
-        Assert.DoesNotContain("h6SiteDelete", DeleteRow(site.Admin(), "Admin_SiteInfo_Manage.aspx", id, "h6SiteDelete"))
+        Assert.DoesNotContain("h6SiteDelete", site.Admin().DeleteRow("Admin_SiteInfo_Manage.aspx", id, "h6SiteDelete"))
         Assert.Equal("0", site.Sql("select count(*) from SiteExample where Site_ID=" & id))
     End Sub
 

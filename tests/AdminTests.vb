@@ -87,10 +87,7 @@ Public Class AdminTests
         Dim id As String = site.Sql("select max(ifnull((select max(Aid) from [Admin]),0), ifnull((select max(UserID) from [User]),0)) + 1")
         SeedAdmin("h5del", "pw", id)
         site.Sql(String.Format("insert into [User] (UserID,UserName,UserDateAdd) values ({0},'h5deluser','2020-01-01 00:00:00')", id))
-        Dim client As WebClient = site.Admin()
-        Dim page As String = client.GetPage("Admin_Admin_Manage.aspx")
-        Dim target As String = Regex.Match(page, "<td>" & id & "</td><td>h5del</td>.*?__doPostBack\(&#39;([^&]*)&#39;", RegexOptions.Singleline).Groups(1).Value
-        page = client.Post("Admin_Admin_Manage.aspx", page, "__EVENTTARGET", target, "__EVENTARGUMENT", "")
+        Dim page As String = site.Admin().DeleteRow("Admin_Admin_Manage.aspx", id, "h5del")
         Assert.DoesNotContain("h5del<", page)
         Assert.Equal("0", site.Sql("select count(*) from [Admin] where Aid=" & id))
         Assert.Equal("1", site.Sql("select count(*) from [Admin] where [Admin]='admin'"))

@@ -135,6 +135,15 @@ Public Class WebClient
         Return response.Content.ReadAsStringAsync().GetAwaiter().GetResult()
     End Function
 
+    ' Gets the grid page at url and clicks the delete link of the row that starts with the given
+    ' id and name cells; returns the answer.
+    Public Function DeleteRow(ByVal url As String, ByVal id As String, ByVal name As String) As String
+        Dim page As String = GetPage(url)
+        Dim link As Match = Regex.Match(page, "<td>" & id & "</td><td>" & name & "</td>.*?__doPostBack\(&#39;([^&]+)&#39;", RegexOptions.Singleline)
+        Assert.True(link.Success)
+        Return Post(url, page, "__EVENTTARGET", link.Groups(1).Value)
+    End Function
+
     ' Signs in to the back office, reading the captcha from the test-only page unless one is given;
     ' returns the answer.
     Public Function AdminLogin(Optional ByVal name As String = "admin", Optional ByVal password As String = "admin", Optional ByVal captcha As String = Nothing) As String
