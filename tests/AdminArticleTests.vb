@@ -171,8 +171,9 @@ Public Class AdminArticleTests
         Dim big As String = Unique("AT分页类")
         Dim bigId As String = AddBigClass(big)
         Dim smallId As String = AddSmallClass(Unique("AT分页小"), bigId, 1)
+        ' Articles 03 and 02, on either side of the page break, share a date.
         For i As Integer = 1 To 12
-            AddArticle(word & i.ToString("00"), bigId, smallId, i)
+            AddArticle(word & i.ToString("00"), bigId, smallId, If(i = 2, 3, i))
         Next
         Dim otherId As String = AddBigClass(Unique("AT分页他"))
         AddArticle(word & "他", otherId, AddSmallClass(Unique("AT分页他小"), otherId, 1), 20)
@@ -204,7 +205,7 @@ Public Class AdminArticleTests
 
     <Fact>
     Public Sub AnEditIsSavedIncludingANewSmallClass()
-        Dim title As String = Unique("AT改前"), newTitle As String = Unique("AT改后")
+        Dim title As String = Unique("AT改前") & "&amp;1", newTitle As String = Unique("AT改后")
         Dim bigA As String = AddBigClass(Unique("AT改甲")), bigB As String = AddBigClass(Unique("AT改乙"))
         Dim id As String = AddArticle(title, bigA, AddSmallClass(Unique("AT改小"), bigA, 1), 1)
         Dim smallB As String = AddSmallClass(Unique("AT改小"), bigB, 1)

@@ -36,9 +36,10 @@ Public Class AdminContentTests
 
     <Fact>
     Public Sub EditedUserKeepsTheChange()
-        Dim id As String = Seed("[User]", "UserName,UserEmail,UserSex,UserCity,UserDateAdd", "'h6Edit','old@x.cn','男','上海市'")
+        Dim id As String = Seed("[User]", "UserName,UserEmail,UserSex,UserCity,UserDateAdd", "'h6Edit','old&amp;x@x.cn','男','上海市'")
         Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_User_Edit.aspx?UserID=" & id
+        Assert.Contains("value=""old&amp;x@x.cn""", client.GetPage(url))
         Assert.Contains("更新成功", client.Post(url, client.GetPage(url), "txt_username", "h6Edit", "txt_email", "new@x.cn", "ddl_sex", "男", "ddl_city", "广东省", "Button1", "更新"))
         Dim page As String = client.GetPage(url)
         Assert.Contains("value=""new@x.cn""", page)
@@ -62,11 +63,15 @@ Public Class AdminContentTests
 
     <Fact>
     Public Sub EditedNoticeMovesAboveNewerOnes()
-        Dim id As String = Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", "'h6Old','text'", "2001-01-01 00:00:00")
-        Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", "'h6Recent','text'", Now.AddMinutes(-1).ToString("yyyy-MM-dd HH:mm:ss"))
+        Dim id As String = Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", "'h6Old','a &amp; b'", "2001-01-01 00:00:00")
+        Dim recent As String = Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", "'h6Recent','text'", Now.AddMinutes(-1).ToString("yyyy-MM-dd HH:mm:ss"))
         Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_Note_Edit.aspx?Note_ID=" & id
-        Assert.Contains("更新成功", client.Post(url, client.GetPage(url), "txt_note_title", "h6Edited", "txt_note_content", "new text", "Button1", "更新"))
+        Dim page As String = client.GetPage(url)
+        Assert.Contains("a &amp; b</textarea>", page)
+        ' Another administrator opens another notice before this one is saved.
+        site.Admin().GetPage("Admin_Note_Edit.aspx?Note_ID=" & recent)
+        Assert.Contains("更新成功", client.Post(url, page, "txt_note_title", "h6Edited", "txt_note_content", "new text", "Button1", "更新"))
         Dim list As String = client.GetPage("Admin_Note_Manage.aspx")
         Assert.InRange(list.IndexOf("h6Edited"), 0, list.IndexOf("h6Recent"))
     End Sub
@@ -74,8 +79,9 @@ Public Class AdminContentTests
     <Fact>
     Public Sub NoticeListShowsOlderNoticesOnPage2()
         ' The newest eleven notices for this test only; removed again so the home page is not held.
+        ' The last on page 1 and the one on page 2 share a date.
         For i As Integer = 1 To 11
-            Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", String.Format("'h6Page{0:00}','text'", i), String.Format("2099-01-{0:00} 00:00:00", i))
+            Seed("SiteNote", "Note_Title,Note_Content,Note_Add_Date", String.Format("'h6Page{0:00}','text'", i), String.Format("2099-01-{0:00} 00:00:00", Math.Max(i, 2)))
         Next
         Try
             Dim client As WebClient = site.Admin()
@@ -102,10 +108,12 @@ Public Class AdminContentTests
 
     <Fact>
     Public Sub EditedSiteKeepsTheChange()
-        Dim id As String = Seed("SiteExample", "Site_Name,Site_Url,Site_Picture,Site_Intro,Site_Add_Date", "'h6SiteEdit','http://old.example','images/old.gif','intro'")
+        Dim id As String = Seed("SiteExample", "Site_Name,Site_Url,Site_Picture,Site_Intro,Site_Add_Date", "'h6SiteEdit','http://old.example','images/old.gif','intro &amp; more'")
         Dim client As WebClient = site.Admin()
         Dim url As String = "Admin_SiteInfo_Edit.aspx?Site_ID=" & id
-        Assert.Contains("value=""images/old.gif""", client.GetPage(url))
+        Dim page As String = client.GetPage(url)
+        Assert.Contains("value=""images/old.gif""", page)
+        Assert.Contains("intro &amp; more</textarea>", page)
         Assert.Contains("更新成功", client.Post(url, client.GetPage(url), "txt_site_name", "h6SiteEdited", "txt_site_url", "http://new.example", "txt_site_pic", "images/new.gif", "txt_site_intro", "intro", "Button1", "更新"))
         Assert.Equal("h6SiteEdited|http://new.example|images/new.gif", site.Sql("select Site_Name || '|' || Site_Url || '|' || Site_Picture from SiteExample where Site_ID=" & id))
     End Sub

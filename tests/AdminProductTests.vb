@@ -79,8 +79,9 @@ Public Class AdminProductTests
     <Fact>
     Public Sub CategoryLinkFiltersProductsAndPagingKeepsTheFilter()
         Dim id As String = SeedCategory("h8cat-filter")
+        ' Products 02 and 01, on either side of the page break, share a date.
         For i As Integer = 1 To 11
-            SeedProduct(String.Format("h8f{0:00}", i), id, String.Format("2090-01-{0:00} 08:00:00", i))
+            SeedProduct(String.Format("h8f{0:00}", i), id, String.Format("2090-01-{0:00} 08:00:00", Math.Max(i, 2)))
         Next
         SeedProduct("h8f-other", SeedCategory("h8cat-other"), "2090-02-01 08:00:00")
         Dim client As WebClient = site.Admin()
@@ -142,6 +143,26 @@ Public Class AdminProductTests
         Dim mine As String = user.GetPage("UserViewOrder.aspx")
         Assert.Contains("已处理", mine)
         Assert.DoesNotContain("未处理", mine)
+    End Sub
+
+    <Fact>
+    Public Sub OrdersOfOneDateAreAllListedOverTwoPages()
+        ' Eleven open and eleven confirmed orders of one date, newer than the other tests' orders;
+        ' removed again so those stay on page 1.
+        For i As Integer = 1 To 11
+            SeedOrder("h8same0-" & i, 0, "2099-01-01 08:00:00")
+            SeedOrder("h8same1-" & i, 1, "2099-01-01 08:00:00")
+        Next
+        Try
+            Dim client As WebClient = site.Admin()
+            For Each url As String In {"Admin_Order_Manage.aspx", "Admin_Order_Conformed_Manage.aspx"}
+                Dim first As String = client.GetPage(url)
+                Dim both As String = first & client.Post(url, first, "__EVENTTARGET", "pager", "__EVENTARGUMENT", "2")
+                Assert.Equal(11, Regex.Matches(both, ">(h8same\d-\d+)<").Select(Function(m) m.Value).Distinct().Count())
+            Next
+        Finally
+            site.Sql("delete from ProductOrder where ProductOrderID like 'h8same%'")
+        End Try
     End Sub
 
     <Fact>

@@ -19,6 +19,7 @@ Public Class AdminTests
     Public Sub AdminSignsInWithCaptchaAndOpensTheBackOffice()
         Dim client As New WebClient(site)
         Assert.Contains("Admin_menu.aspx", client.AdminLogin())
+        Assert.Equal("admin", client.GetPage("images/vnum.aspx?name=admin"))
         Assert.Contains("Admin_logout.aspx", client.GetPage("Admin_menu.aspx"))
         Assert.Contains("myDG1", client.GetPage("Admin_Admin_Manage.aspx"))
     End Sub
@@ -28,7 +29,11 @@ Public Class AdminTests
         Dim client As New WebClient(site)
         Assert.Contains("验证码错误", client.AdminLogin(captcha:="0-0"))
         Assert.False(SignedIn(client))
-        Dim page As String = client.AdminLogin(password:="wrong")
+        ' No captcha was drawn for this session, and none is typed.
+        Dim page As String = client.GetPage("Admin_login.aspx")
+        Assert.Contains("验证码错误", client.Post("Admin_login.aspx", page, "txt_username", "admin", "txt_password", "admin", "txt_yzm", "", "Button1", "登录"))
+        Assert.False(SignedIn(client))
+        page = client.AdminLogin(password:="wrong")
         Assert.Contains("用户名不存在或者密码错误", page)
         Assert.DoesNotContain("验证码错误", page)
         Assert.False(SignedIn(client))

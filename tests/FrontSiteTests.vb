@@ -12,9 +12,10 @@ Public Class FrontSiteTests
         Return site.Sql(String.Format("insert into Product (ProductName,ProductPrice,ProductVipPrice,ProductAddDate) values ('{0}',999,{1},'2020-01-01 00:00:00'); select last_insert_rowid();", name, vipPrice))
     End Function
 
-    Private Function PostOrder(ByVal web As WebClient, ByVal productId As String, ByVal person As String) As String
+    ' Sends the order form of the product, the one given or else a new one.
+    Private Function PostOrder(ByVal web As WebClient, ByVal productId As String, ByVal person As String, Optional ByVal form As String = Nothing) As String
         Dim url As String = "ProductOrder.aspx?ProductID=" & productId
-        Return web.Post(url, web.GetPage(url), "txt_username", person, "txt_email", "a@b.cn", "txt_domain", "h4.cn", "txt_tel", "12345678", "txt_address", "上海", "Button1", "提交订单")
+        Return web.Post(url, If(form, web.GetPage(url)), "txt_username", person, "txt_email", "a@b.cn", "txt_domain", "h4.cn", "txt_tel", "12345678", "txt_address", "上海", "Button1", "提交订单")
     End Function
 
     <Fact>
@@ -33,11 +34,14 @@ Public Class FrontSiteTests
         Assert.Contains("2030", notice)
     End Sub
 
+    Private Function Register(ByVal name As String, ByVal password As String) As String
+        Dim web As New WebClient(site)
+        Return web.Post("UserRegister.aspx", web.GetPage("UserRegister.aspx"), "txt_username", name, "txt_password", password, "txt_passwordcon", password, "txt_email", "h4@a.cn", "ddl_sex", "女", "ddl_city", "北京市", "txt_code", "100000", "txt_tel", "12345678", "txt_address", "北京", "Button1", "注册")
+    End Function
+
     <Fact>
     Public Sub NewUserIsSavedWithMd5PasswordAndCanLogIn()
-        Dim web As New WebClient(site)
-        Dim done As String = web.Post("UserRegister.aspx", web.GetPage("UserRegister.aspx"), "txt_username", "h4new", "txt_password", "pw1", "txt_passwordcon", "pw1", "txt_email", "h4@a.cn", "ddl_sex", "女", "ddl_city", "北京市", "txt_code", "100000", "txt_tel", "12345678", "txt_address", "北京", "Button1", "注册")
-        Assert.Contains("注册完成", done)
+        Assert.Contains("注册完成", Register("h4new", "pw1"))
         Assert.Equal(SiteFixture.Md5("pw1") & "|北京市|女", site.Sql("select UserPassword||'|'||UserCity||'|'||UserSex from [User] where UserName='h4new'"))
         Assert.Contains("欢迎您，h4new", New WebClient(site).UserLogin("h4new", "pw1"))
     End Sub
@@ -45,10 +49,14 @@ Public Class FrontSiteTests
     <Fact>
     Public Sub TakenUserNameIsRefusedAndNotSavedTwice()
         site.AddUser("h4taken", "old")
-        Dim web As New WebClient(site)
-        Dim answer As String = web.Post("UserRegister.aspx", web.GetPage("UserRegister.aspx"), "txt_username", "h4taken", "txt_password", "new", "txt_passwordcon", "new", "txt_email", "h4@a.cn", "ddl_city", "北京市", "txt_code", "100000", "txt_tel", "12345678", "txt_address", "北京", "Button1", "注册")
-        Assert.Contains("alert('此用户名已经被是使用", answer)
+        Assert.Contains("alert('此用户名已经被是使用", Register("h4taken", "new"))
         Assert.Equal("1", site.Sql("select count(*) from [User] where UserName='h4taken'"))
+        ' A name that HTML encoding changes is saved encoded: found so, with or without spaces
+        ' around it, and logs in.
+        Assert.DoesNotContain("alert(", Register("h4&taken", "pw"))
+        Assert.Contains("alert('此用户名已经被是使用", Register(" h4&taken ", "new"))
+        Assert.Equal("1", site.Sql("select count(*) from [User] where UserName like '%h4&amp;taken%'"))
+        Assert.Contains("欢迎您，h4&amp;taken", New WebClient(site).UserLogin("h4&taken", "pw"))
     End Sub
 
     <Fact>
@@ -83,6 +91,11 @@ Public Class FrontSiteTests
         Assert.Contains(">123.5</span>", form)
         Assert.Contains("您的订单已提交", PostOrder(web, productId, "H4Person"))
         Assert.Equal(productId & "|123.5|" & userId & "|0", site.Sql("select ProductID||'|'||ProductOrderPrice||'|'||UserID||'|'||IsOrderConformed from ProductOrder where OrderPersonName='H4Person'"))
+        ' A product removed after its form was shown saves no order and then shows no form.
+        site.Sql("delete from Product where ProductID=" & productId)
+        Assert.DoesNotContain("您的订单已提交", PostOrder(web, productId, "H4Gone", form))
+        Assert.Equal("0", site.Sql("select count(*) from ProductOrder where OrderPersonName='H4Gone'"))
+        Assert.DoesNotContain("name=""txt_username""", web.GetPage("ProductOrder.aspx?ProductID=" & productId))
     End Sub
 
     <Fact>
@@ -100,8 +113,9 @@ Public Class FrontSiteTests
         Dim productId As String = AddProduct("H4Listed", "5")
         Dim userId As String = site.AddUser("h4lister", "pw")
         Dim otherId As String = site.AddUser("h4other", "pw")
+        ' Orders 03 and 02, on either side of the page break, share a date.
         For i As Integer = 1 To 12
-            site.Sql(String.Format("insert into ProductOrder (ProductOrderID,ProductID,OrderPersonName,UserID,IsOrderConformed,OrderAddDate) values ('H4NO{0:00}',{1},'p',{2},{3},'2021-03-{0:00} 08:00:00')", i, productId, userId, If(i = 12, 1, 0)))
+            site.Sql(String.Format("insert into ProductOrder (ProductOrderID,ProductID,OrderPersonName,UserID,IsOrderConformed,OrderAddDate) values ('H4NO{0:00}',{1},'p',{2},{3},'2021-03-{4:00} 08:00:00')", i, productId, userId, If(i = 12, 1, 0), If(i = 2, 3, i)))
         Next
         site.Sql(String.Format("insert into ProductOrder (ProductOrderID,ProductID,OrderPersonName,UserID,IsOrderConformed,OrderAddDate) values ('H4NOX',{0},'p',{1},0,'2021-03-20 08:00:00')", productId, otherId))
         Dim web As New WebClient(site)

@@ -19,8 +19,8 @@ Public Class SiteFixture
         CopyFolder(Path.Combine(repo, "001_SolvaRia", "src"), Root)
         File.Delete(Path.Combine(Root, "db", "db4.mdb"))
         ' Test-only page in this copy, in the open images folder: shows the captcha text of the
-        ' caller's session.
-        File.WriteAllText(Path.Combine(Root, "images", "vnum.aspx"), "<%@ Page Language=""vb"" %><%= Session(""VNum"") %>")
+        ' caller's session, or the session value that ?name= names.
+        File.WriteAllText(Path.Combine(Root, "images", "vnum.aspx"), "<%@ Page Language=""vb"" %><%= Session(If(Request(""name""), ""VNum"")) %>")
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port

@@ -75,7 +75,6 @@ Public Class Admin_Add_SiteInfo
         sqlString = "insert into SiteExample (Site_Name,Site_Url,Site_Picture,Site_Intro,Site_Add_Date) " & _
                     "values (@Site_Name,@Site_Url,@Site_Picture,@Site_Intro,@Site_Add_Date)"
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
 
         myCmd.Parameters.Add("@Site_Name", Server.HtmlEncode(txt_site_name.Text))
@@ -84,8 +83,12 @@ Public Class Admin_Add_SiteInfo
         myCmd.Parameters.Add("@Site_Intro", Server.HtmlEncode(txt_site_intro.Text))
         myCmd.Parameters.Add("@Site_Add_Date", Now.ToString)
 
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")

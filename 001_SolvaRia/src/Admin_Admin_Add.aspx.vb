@@ -50,7 +50,7 @@ Public Class Admin_Admin_Add
 
     Sub btn_SaveAll(ByVal s As Object, ByVal e As EventArgs)
         connStr = ConfigurationSettings.AppSettings("dbStr") & Server.MapPath(ConfigurationSettings.AppSettings("dbPath"))
-        Me.KillReName(Trim(txt_username.Text))
+        Me.KillReName(Server.HtmlEncode(Trim(txt_username.Text)))
     End Sub
 
 
@@ -58,13 +58,16 @@ Public Class Admin_Admin_Add
         UserPasswordMD5 = FormsAuthentication.HashPasswordForStoringInConfigFile(txt_password.Text, "MD5")
         sqlString = "insert into [Admin] ([Admin],[Password],Level) values (@[Admin],@[Password],@Level)"
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
-        myCmd.Parameters.Add("@[Admin]", Server.HtmlEncode(txt_username.Text))
+        myCmd.Parameters.Add("@[Admin]", Server.HtmlEncode(Trim(txt_username.Text)))
         myCmd.Parameters.Add("@[Password]", UserPasswordMD5)
         myCmd.Parameters.Add("@Level", 4)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")
         Response.Write("	<HEAD>")

@@ -38,7 +38,7 @@ Public Class Admin_Admin_Modify
     Dim myConn As OleDbConnection
     Dim myCmd As OleDbCommand
     Dim myDR As OleDbDataReader
-    Shared AID As Integer
+    Dim AID As Integer
     Public connStr As String
     Dim AdminPasswordMD5 As String
     '将此出配置文件拷贝到自己的Web站点目录中，放哪都行。
@@ -59,12 +59,14 @@ Public Class Admin_Admin_Modify
         sqlString = "SELECT [Admin] FROM [Admin] WHERE AID=" & AID
         myConn = New OleDbConnection(connStr)
         myConn.Open()
-        myCmd = New OleDbCommand(sqlString, myConn)
-        myDR = myCmd.ExecuteReader()
-        myDR.Read()
-        lbl_username.Text = myDR.Item("Admin")
-        myDR.Close()
-        myConn.Close()
+        Try
+            myCmd = New OleDbCommand(sqlString, myConn)
+            myDR = myCmd.ExecuteReader()
+            If myDR.Read() Then lbl_username.Text = myDR.Item("Admin")
+            myDR.Close()
+        Finally
+            myConn.Close()
+        End Try
     End Sub
 
     Sub btn_UpdatePassword(ByVal s As Object, ByVal e As System.EventArgs)

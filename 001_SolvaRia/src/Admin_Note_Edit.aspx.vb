@@ -32,7 +32,7 @@ Public Class Admin_Note_Edit
     Dim myCmd As OleDb.OleDbCommand
     Dim myDR As OleDb.OleDbDataReader
 
-    Shared nID As Integer
+    Dim nID As Integer
     Public connStr As String
 
     ''' <summary>
@@ -62,22 +62,26 @@ Public Class Admin_Note_Edit
         myCmd = New OleDb.OleDbCommand(sqlString, myConn)
         ''打开
         myCmd.Connection.Open()
-        ''输出流位置到第一条
-        myDR = myCmd.ExecuteReader()
-        ''读取第一行
-        myDR.Read()
+        Try
+            ''输出流位置到第一条
+            myDR = myCmd.ExecuteReader()
+            ''读取第一行
+            myDR.Read()
 
-        ''textbox.text改变显示内容
-        txt_note_title.Text = myDR("Note_Title").ToString()
-        ''注意数据库里写的缩写：Note_Content!!!
-        txt_note_content.Text = myDR("Note_Content").ToString()
-        ''关闭，关闭。
-        myDR.Close()
-        myCmd.Connection.Close()
+            ''textbox.text改变显示内容
+            txt_note_title.Text = Server.HtmlDecode(myDR("Note_Title").ToString())
+            ''注意数据库里写的缩写：Note_Content!!!
+            txt_note_content.Text = Server.HtmlDecode(myDR("Note_Content").ToString())
+            ''关闭，关闭。
+            myDR.Close()
+        Finally
+            myCmd.Connection.Close()
+        End Try
     End Sub
 
     Sub btn_updateAll(ByVal s As Object, ByVal e As EventArgs)
         '''更新
+        nID = CInt(Request("Note_ID"))
         sqlString = "Update SiteNote Set Note_Title=@Note_Title,Note_Content=@Note_Content,Note_Add_Date=@Note_Add_Date where Note_ID=" & nID
         ''连接
         myConn = New OleDb.OleDbConnection(connStr)
@@ -87,7 +91,8 @@ Public Class Admin_Note_Edit
         myCmd = New OleDb.OleDbCommand(sqlString, myConn)
         ''为参数赋值
         myCmd.Parameters.Add("@Note_Title", Server.HtmlEncode(txt_note_title.Text))
-        ' Text is stored HTML-encoded, e.g. "<b>" becomes "&lt;b&gt;". Parameters bind by
+        ' Text is stored HTML-encoded, e.g. "<b>" becomes "&lt;b&gt;", and decoded again when
+        ' loaded, so each save encodes it once. Parameters bind by
         ' position, so these three Add calls must stay in placeholder order.
         myCmd.Parameters.Add("@Note_Content", Server.HtmlEncode(txt_note_content.Text))
         ' The save time becomes Note_Add_Date, which Admin_Note_Manage sorts by.

@@ -64,8 +64,8 @@ Public Class Admin_Note_Manage
         ''总行数
         Me.pager.RecordCount = getPageCount()
 
-        ' Later pages skip the newest (CurrentPageIndex - 1) * PageSize Note_Add_Date values with
-        ' NOT IN, e.g. page 4 at size 10 skips 30.
+        ' Later pages skip the newest (CurrentPageIndex - 1) * PageSize notes by Note_ID with
+        ' NOT IN, e.g. page 4 at size 10 skips 30; Note_ID orders notes of the same date.
         Dim thisPageCount As Integer = Me.pager.RecordCount - Me.pager.CurrentPageIndex * Me.pager.PageSize
         ''计算当前有多少行(就是还有多少行，虽然没有循环，但是能计算出当前的)
         Dim nowPageCount As Integer = thisPageCount + Me.pager.PageSize
@@ -74,11 +74,11 @@ Public Class Admin_Note_Manage
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
         If Me.pager.CurrentPageIndex = 1 Then
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "select top " & Me.pager.PageSize & " Note_ID,Note_Title,Note_Add_Date from SiteNote order by Note_Add_Date DESC "
+            SqlString = "select top " & Me.pager.PageSize & " Note_ID,Note_Title,Note_Add_Date from SiteNote order by Note_Add_Date DESC,Note_ID DESC "
 
         Else
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "select top " & Me.pager.PageSize & " Note_ID,Note_Title,Note_Add_Date from SiteNote where Note_Add_Date not in (select top " & nowRowCount & " Note_Add_Date from SiteNote order by Note_Add_Date DESC) order by Note_Add_Date DESC "
+            SqlString = "select top " & Me.pager.PageSize & " Note_ID,Note_Title,Note_Add_Date from SiteNote where Note_ID not in (select top " & nowRowCount & " Note_ID from SiteNote order by Note_Add_Date DESC,Note_ID DESC) order by Note_Add_Date DESC,Note_ID DESC "
         End If
 
         ''数据库连接赋值（库保存到connStr）

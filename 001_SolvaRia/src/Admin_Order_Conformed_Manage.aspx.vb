@@ -64,7 +64,7 @@ Public Class Admin_Order_Conformed_Manage
         ''总行数
         Me.pager.RecordCount = getPageCount()
 
-        ' Pages after the first exclude the newest (CurrentPageIndex - 1) * PageSize dates, so
+        ' Pages after the first exclude the newest (CurrentPageIndex - 1) * PageSize orders, so
         ' page 2 at size 10 excludes 10. This value is the rows left after the current page: 25
         ' rows on page 2 leaves 5.
         Dim thisPageCount As Integer = Me.pager.RecordCount - Me.pager.CurrentPageIndex * Me.pager.PageSize
@@ -75,11 +75,11 @@ Public Class Admin_Order_Conformed_Manage
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
         If Me.pager.CurrentPageIndex = 1 Then
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE IsOrderConformed=TRUE ORDER BY OrderAddDate DESC "
+            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC "
 
         Else
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderAddDate NOT IN (SELECT TOP " & nowRowCount & " OrderAddDate FROM ProductOrder WHERE IsOrderConformed=TRUE ORDER BY OrderAddDate DESC) AND IsOrderConformed=TRUE ORDER BY OrderAddDate DESC "
+            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderID NOT IN (SELECT TOP " & nowRowCount & " OrderID FROM ProductOrder WHERE IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC) AND IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 
         ''数据库连接赋值（库保存到connStr）

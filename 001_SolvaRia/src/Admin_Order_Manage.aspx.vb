@@ -65,7 +65,7 @@ Public Class Admin_Order_Manage
         Me.pager.RecordCount = getPageCount()
 
         ' Page 1 is a plain TOP query. Later pages drop the newest (CurrentPageIndex - 1) *
-        ' PageSize OrderAddDate values, so page 3 at size 10 skips 20. This value is the rows left
+        ' PageSize orders by OrderID, so page 3 at size 10 skips 20. This value is the rows left
         ' after the current page: 23 rows on page 2 leaves 3.
         Dim thisPageCount As Integer = Me.pager.RecordCount - Me.pager.CurrentPageIndex * Me.pager.PageSize
         ''计算当前有多少行(就是还有多少行，虽然没有循环，但是能计算出当前的)
@@ -75,11 +75,11 @@ Public Class Admin_Order_Manage
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
         If Me.pager.CurrentPageIndex = 1 Then
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE IsOrderConformed=false ORDER BY OrderAddDate DESC "
+            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC "
 
         Else
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderAddDate NOT IN (SELECT TOP " & nowRowCount & " OrderAddDate FROM ProductOrder WHERE IsOrderConformed=false ORDER BY OrderAddDate DESC) AND IsOrderConformed=false ORDER BY OrderAddDate DESC "
+            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderID NOT IN (SELECT TOP " & nowRowCount & " OrderID FROM ProductOrder WHERE IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC) AND IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 
         ''数据库连接赋值（库保存到connStr）

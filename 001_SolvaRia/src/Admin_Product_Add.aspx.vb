@@ -87,7 +87,6 @@ Public Class Admin_Product_Add
         ' placeholders.
         sqlString = "insert into Product (ProductName,ProductPrice,ProductVipPrice,ProductNumericID,ProductCategoryID,ProductContent,ProductPicture,ProductAddDate) values (@ProductName,@ProductPrice,@ProductVipPrice,@ProductNumericID,@ProductCategoryID,@ProductContent,@ProductPicture,@ProductAddDate)"
         myConn = New System.Data.OleDb.OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New System.Data.OleDb.OleDbCommand(sqlString, myConn)
         myCmd.Parameters.Add("@ProductName", txt_Pro_Name.Text)
         myCmd.Parameters.Add("@ProductPrice", txt_Pro_P.Text)
@@ -99,8 +98,12 @@ Public Class Admin_Product_Add
         myCmd.Parameters.Add("@ProductPicture", txt_Pro_Pic.Text)
         ' Stored as text of the server's local time, in the current culture's format.
         myCmd.Parameters.Add("@ProductAddDate", Now.ToString)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
         ' A complete success page is written, and Response.End stops the form page from rendering
         ' after it.

@@ -141,7 +141,7 @@ Public Class Admin_Product_Category
                 myConn = New OleDbConnection(connStr)
                 myConn.Open()
                 myCmd = New OleDbCommand(sqlstring, myConn)
-                myCmd.Parameters.Add("@ProductCategoryName", txt_bigclass.Text)
+                myCmd.Parameters.Add("@ProductCategoryName", Trim(txt_bigclass.Text))
                 myCmd.Parameters.Add("@ProductCategoryOrder", order)
                 myCmd.ExecuteNonQuery()
                 myConn.Close()
@@ -168,8 +168,8 @@ Public Class Admin_Product_Category
             Return ""
 
         Catch ex As OleDbException
-            ' A database error is reported as "no match", so the caller goes on to insert.
-            Return ""
+            ' A database error is not a "no match": it is passed on, and nothing is inserted.
+            Throw
         Finally
             ' Runs on every path, including the early Returns, so the connection is always closed.
             myConn.Close()

@@ -20,10 +20,10 @@ Public Class Admin_Product_Edit
     Dim ProductCategoryID As Short
     Public connStr As String
     ''' <summary>
-    ''' Shared, so one value serves every request in the application. Page_Load overwrites it from
-    ''' the query string on each request, before the update handler reads it.
+    ''' A field of this page instance: Page_Load sets it from the query string on each request,
+    ''' before the update handler reads it.
     ''' </summary>
-    Shared ProductID As Integer
+    Dim ProductID As Integer
 #Region " Web 窗体设计器生成的代码 "
 
     '该调用是 Web 窗体设计器所必需的。
@@ -75,22 +75,23 @@ Public Class Admin_Product_Edit
         myConn = New OleDb.OleDbConnection(connStr)
         myCmd = New OleDb.OleDbCommand(sqlString, myConn)
         myCmd.Connection.Open()
-
-        myDR = myCmd.ExecuteReader()
-        ' A ProductID with no matching row makes the reads below throw.
-        myDR.Read()
-        Me.DDL_Category.SelectedValue = CStr(myDR("ProductCategoryID"))
-        ' CStr throws on a null column. Only the picture uses ToString, so a null picture shows as
-        ' empty.
-        Me.txt_Pro_Name.Text = CStr(myDR("ProductName"))
-        Me.txt_Pro_P.Text = CStr(myDR("ProductPrice"))
-        Me.txt_Pro_VP.Text = CStr(myDR("ProductVipPrice"))
-        Me.txt_Pro_Num.Text = CStr(myDR("ProductNumericID"))
-        Me.txt_Pro_Intro.Text = CStr(myDR("ProductContent"))
-        Me.txt_Pro_Pic.Text = myDR("ProductPicture").ToString()
-        myDR.Close()
-
-        myCmd.Connection.Close()
+        Try
+            myDR = myCmd.ExecuteReader()
+            ' A ProductID with no matching row makes the reads below throw.
+            myDR.Read()
+            Me.DDL_Category.SelectedValue = CStr(myDR("ProductCategoryID"))
+            ' CStr throws on a null column. Only the picture uses ToString, so a null picture shows as
+            ' empty.
+            Me.txt_Pro_Name.Text = CStr(myDR("ProductName"))
+            Me.txt_Pro_P.Text = CStr(myDR("ProductPrice"))
+            Me.txt_Pro_VP.Text = CStr(myDR("ProductVipPrice"))
+            Me.txt_Pro_Num.Text = CStr(myDR("ProductNumericID"))
+            Me.txt_Pro_Intro.Text = CStr(myDR("ProductContent"))
+            Me.txt_Pro_Pic.Text = myDR("ProductPicture").ToString()
+            myDR.Close()
+        Finally
+            myCmd.Connection.Close()
+        End Try
     End Sub
 
     Public Sub BindProductCategoryData()
@@ -115,7 +116,6 @@ Public Class Admin_Product_Edit
             sqlString = "Update Product Set ProductName=@ProductName,ProductPrice=@ProductPrice,ProductVipPrice=@ProductVipPrice,ProductNumericID=@ProductNumericID,ProductContent=@ProductCotent,ProductPicture=@ProductPicture,ProductCategoryID=@ProductCategoryID where ProductID=" & ProductID
         End If
         myConn = New OleDb.OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDb.OleDbCommand(sqlString, myConn)
         ' Parameters bind by position, not by name, so names need not match (as with
         ' @ProductCotent), but the Add order must follow the placeholders in the SQL.
@@ -130,8 +130,12 @@ Public Class Admin_Product_Edit
         myCmd.Parameters.Add("@ProductCategoryID", Short.Parse(CStr(Me.DDL_Category.SelectedValue)))
         ' The date is sent as text in the server's current culture format.
         myCmd.Parameters.Add("@ProductAddDate", Now.ToString())
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")

@@ -65,14 +65,13 @@ Public Class Admin_Product_Manage
 
         '用不同的j值分页
         If pager.CurrentPageIndex = 1 Then
-            ' Page 1 takes the newest PageSize rows directly. Later pages skip the j newest dates:
-            ' with PageSize 10 on page 3, j = 20, so rows whose ProductAddDate is among the 20
-            ' newest are excluded and the next 10 are taken. Any row that shares a date with a
-            ' skipped row is skipped too, so pages line up only while dates are distinct.
-            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) order by ProductAddDate DESC "
+            ' Page 1 takes the newest PageSize rows directly. Later pages skip the j newest rows:
+            ' with PageSize 10 on page 3, j = 20, so the 20 newest ProductIDs are excluded and the
+            ' next 10 are taken. ProductID orders rows of the same date, so none is skipped.
+            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) order by ProductAddDate DESC,ProductID DESC "
         Else
             '是先从ProductAddDate的倒叙里数掉j个，再从剩余的记录里取出PageSize个，排序方式和前面的一样是desc
-            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where ProductAddDate not in (select top " & j & " ProductAddDate from Product order by ProductAddDate DESC) order by ProductAddDate DESC "
+            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where ProductID not in (select top " & j & " ProductID from Product order by ProductAddDate DESC,ProductID DESC) order by ProductAddDate DESC,ProductID DESC "
         End If
 
         myConn = New OleDb.OleDbConnection(connStr)
@@ -103,10 +102,10 @@ Public Class Admin_Product_Manage
             ' classType is spliced into the SQL as a column name, and the callers pass
             ' "ProductCategoryID". The subquery repeats the filter so that j counts only rows of
             ' that category.
-            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC "
+            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC "
         Else
             '是先从ProductAddDate的倒叙里数掉j个，再从剩余的记录里取出PageSize个，排序方式和前面的一样是desc
-            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where (ProductAddDate not in (select top " & j & " ProductAddDate from Product where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC)) and Product." & classType & "=" & ClassID & " order by ProductAddDate DESC "
+            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where (ProductID not in (select top " & j & " ProductID from Product where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC)) and Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC "
         End If
 
         myConn = New OleDb.OleDbConnection(connStr)
@@ -193,7 +192,13 @@ Public Class Admin_Product_Manage
         myCmd.Parameters("@ProductID").Value = CInt(e.CommandArgument)
         myCmd.ExecuteNonQuery()
         myConn.Close()
-        Me.BindData()
+        ' Counts and binds again the list on show: all products, or the chosen category.
+        If Me.ViewState("currentclass") = 0 Then
+            pager.RecordCount = getPageCount()
+        Else
+            pager.RecordCount = getPageCount(Me.ViewState("currentclassfield"), Me.ViewState("classID"))
+        End If
+        ChangePage(s, New PageChangedEventArgs(pager.CurrentPageIndex))
     End Sub
 
     '获得类的ID

@@ -87,22 +87,23 @@ Public Class Admin_SiteInfo_Edit
 
         '打开数据库连接
         myCmd.Connection.Open()
+        Try
+            'myDR里面存储了读取到的网站数据
+            myDR = myCmd.ExecuteReader
 
-        'myDR里面存储了读取到的网站数据
-        myDR = myCmd.ExecuteReader
-
-        '先读取到第一条数据,只需显示当前网站的数据
-        myDR.Read()
-
-        '显示出在TexBox信息
-        txt_site_name.Text = myDR("Site_Name").ToString
-        txt_site_url.Text = myDR("Site_Url").ToString
-        txt_site_pic.Text = myDR("Site_Picture").ToString
-        txt_site_intro.Text = myDR("Site_Intro").ToString
-        myDR.Close()
-
-        '关闭数据库连接
-        myCmd.Connection.Close()
+            '先读取到第一条数据,只需显示当前网站的数据
+            If myDR.Read() Then
+                '显示出在TexBox信息，存入时编码过的文字先解码
+                txt_site_name.Text = Server.HtmlDecode(myDR("Site_Name").ToString)
+                txt_site_url.Text = Server.HtmlDecode(myDR("Site_Url").ToString)
+                txt_site_pic.Text = myDR("Site_Picture").ToString
+                txt_site_intro.Text = Server.HtmlDecode(myDR("Site_Intro").ToString)
+            End If
+            myDR.Close()
+        Finally
+            '关闭数据库连接
+            myCmd.Connection.Close()
+        End Try
     End Sub
 
     Sub btn_updateAll(ByVal s As Object, ByVal e As EventArgs)
@@ -111,7 +112,6 @@ Public Class Admin_SiteInfo_Edit
         sqlString = "Update SiteExample Set Site_Name=@Site_Name,Site_Url=@Site_Url,Site_Picture=@Site_Picture,Site_Intro=@Site_Intro,Site_Add_Date=@Site_Add_Date where Site_ID=" & siteId
 
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
 
         myCmd.Parameters.Add("@Site_Name", Server.HtmlEncode(txt_site_name.Text))
@@ -120,8 +120,12 @@ Public Class Admin_SiteInfo_Edit
         myCmd.Parameters.Add("@Site_Intro", Server.HtmlEncode(txt_site_intro.Text))
         myCmd.Parameters.Add("@Site_Add_Date", Now.ToString)
 
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")

@@ -50,9 +50,9 @@ Public Class Admin_SiteInfo_Manage
         Dim n As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
         Dim p As Integer
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample order by Site_Add_Date DESC "
+            SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample order by Site_Add_Date DESC,Site_ID DESC "
         Else
-            SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample where Site_Add_Date not in (select top " & n & " Site_Add_Date from SiteExample order by Site_Add_Date DESC) order by Site_Add_Date DESC "
+            SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample where Site_ID not in (select top " & n & " Site_ID from SiteExample order by Site_Add_Date DESC,Site_ID DESC) order by Site_Add_Date DESC,Site_ID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)

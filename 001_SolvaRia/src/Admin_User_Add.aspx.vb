@@ -53,17 +53,16 @@ Public Class Admin_User_Add
     End Sub
     Sub btn_SaveAll(ByVal s As Object, ByVal e As EventArgs)
         connStr = ConfigurationSettings.AppSettings("dbStr") & Server.MapPath(ConfigurationSettings.AppSettings("dbPath"))
-        KillReName(Trim(txt_username.Text))
+        KillReName(Server.HtmlEncode(Trim(txt_username.Text)))
     End Sub
 
     Sub SaveAll()
         UserPasswordMD5 = FormsAuthentication.HashPasswordForStoringInConfigFile(txt_password.Text, "MD5")
         sqlString = "insert into [User] (UserName,UserPassword,UserEmail,UserSex,UserCity,UserCode,UserTel,UserMobile,UserQQ,UserFax,UserAddress,UserDateAdd) values (@UserName,@UserPassword,@UserEmail,@UserSex,@UserCity,@UserCode,@UserTel,@UserMobile,@UserQQ,@UserFax,@UserAddress,@UserDateAdd)"
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
 
-        myCmd.Parameters.Add("@UserName", Server.HtmlEncode(txt_username.Text))
+        myCmd.Parameters.Add("@UserName", Server.HtmlEncode(Trim(txt_username.Text)))
         myCmd.Parameters.Add("@UserPassword", UserPasswordMD5)
         myCmd.Parameters.Add("@UserEmail", Server.HtmlEncode(txt_email.Text))
         myCmd.Parameters.Add("@UserSex", ddl_sex.SelectedValue)
@@ -75,8 +74,12 @@ Public Class Admin_User_Add
         myCmd.Parameters.Add("@UserFax", Server.HtmlEncode(txt_fax.Text))
         myCmd.Parameters.Add("@UserAddress", Server.HtmlEncode(txt_address.Text))
         myCmd.Parameters.Add("@UserDateAdd", Now.ToString)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")
         Response.Write(vbTab & "<HEAD>")

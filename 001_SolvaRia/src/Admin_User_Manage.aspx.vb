@@ -59,11 +59,11 @@ Public Class Admin_User_Manage
         ' page size of 10 skips 20 rows.
         CountPage = (pager.CurrentPageIndex - 1) * pager.PageSize
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] ORDER BY UserDateAdd DESC "
+            SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] ORDER BY UserDateAdd DESC,UserID DESC "
         Else
-            ' This takes the next PageSize rows whose date is not among the newest CountPage
-            ' dates, so every page keeps the newest-first order.
-            SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] WHERE UserDateAdd NOT IN (SELECT TOP " & CountPage & " UserDateAdd FROM [User] ORDER BY UserDateAdd DESC) ORDER BY UserDateAdd DESC "
+            ' This takes the next PageSize rows that are not among the newest CountPage users,
+            ' so every page keeps the newest-first order.
+            SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] WHERE UserID NOT IN (SELECT TOP " & CountPage & " UserID FROM [User] ORDER BY UserDateAdd DESC,UserID DESC) ORDER BY UserDateAdd DESC,UserID DESC "
         End If
         myConn = New OleDbConnection(connStr)
         myConn.Open()

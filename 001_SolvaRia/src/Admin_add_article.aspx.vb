@@ -81,7 +81,7 @@ Public Class Admin_add_article
             Dim scriptStrn As String = "<script>" & ControlChars.Cr & ControlChars.Lf
             scriptStrn += "function OpenWin(){" & ControlChars.Cr & ControlChars.Lf
             scriptStrn += "var str=window.showModalDialog('Upload_Dialog.aspx?rif=images&cif=images',window,'dialogWidth:460px; dialogHeight:330px;help:0;status:0;resizeable:1;')" & ControlChars.Cr & ControlChars.Lf
-            scriptStrn += "if(str!=null)  document.Form1.txt_uploadIMG.value=" + Replace("str['filename']", "myweb", "") & ControlChars.Cr & ControlChars.Lf
+            scriptStrn += "if(str!=null)  document.Form1.txt_uploadIMG.value=str['filename'].replace(/myweb/g,'')" & ControlChars.Cr & ControlChars.Lf
             scriptStrn += "}" & ControlChars.Cr & ControlChars.Lf
             scriptStrn += "</script>" & ControlChars.Cr & ControlChars.Lf
             RegisterClientScriptBlock("clientScript", scriptStrn)
@@ -126,7 +126,6 @@ Public Class Admin_add_article
         sqlString = "insert into article (bc_id,sc_id,title,author,keyword,articlefrom,content,picture,add_date) values (@bc_id,@sc_id,@title,@author,@keyword,@articlefrom,@content,@picture,@add_date)"
 
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
         myCmd.Parameters.Add("@bc_id", CInt(ddl_bigclass.SelectedValue))
         myCmd.Parameters.Add("@sc_id", CInt(Request("ddl_smallclass")))
@@ -137,8 +136,12 @@ Public Class Admin_add_article
         myCmd.Parameters.Add("@content", Server.HtmlEncode(ftb1.Text))
         myCmd.Parameters.Add("@picture", Request("txt_uploadIMG").ToString)
         myCmd.Parameters.Add("@add_date", Now.ToString)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")

@@ -105,18 +105,23 @@ Public Class Admin_edit_article
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(sqlString, myConn)
         myCmd.Connection.Open()
-        myDR = myCmd.ExecuteReader()
-        myDR.Read()
-        ddl_bigclass.SelectedValue = myDR("bc_id")
-        ddl_smallclass.SelectedValue = myDR("sc_id")
-        txt_title.Text = myDR("title").ToString()
-        txt_author.Text = myDR("author").ToString()
-        txt_keyword.Text = myDR("keyword").ToString()
-        txt_from.Text = myDR("articlefrom").ToString()
-        txt_uploadIMG.Text = myDR("picture").ToString()
-        ftb1.Text = myDR("content").ToString()
-        myDR.Close()
-        myCmd.Connection.Close()
+        Try
+            myDR = myCmd.ExecuteReader()
+            If myDR.Read() Then
+                ddl_bigclass.SelectedValue = myDR("bc_id")
+                ddl_smallclass.SelectedValue = myDR("sc_id")
+                ' The text was saved HTML-encoded; decoded here, a save encodes it only once.
+                txt_title.Text = Server.HtmlDecode(myDR("title").ToString())
+                txt_author.Text = Server.HtmlDecode(myDR("author").ToString())
+                txt_keyword.Text = Server.HtmlDecode(myDR("keyword").ToString())
+                txt_from.Text = Server.HtmlDecode(myDR("articlefrom").ToString())
+                txt_uploadIMG.Text = myDR("picture").ToString()
+                ftb1.Text = Server.HtmlDecode(myDR("content").ToString())
+            End If
+            myDR.Close()
+        Finally
+            myCmd.Connection.Close()
+        End Try
     End Sub
 
     Public Sub BindBigClassData()
@@ -154,14 +159,13 @@ Public Class Admin_edit_article
         ' the same order as the placeholders here.
         sqlString = "Update Article Set bc_id=@bc_id,sc_id=@sc_id,title=@title,author=@author,keyword=@keyword,articlefrom=@articlefrom,content=@content,picture=@picture,add_date=@add_date where articleID=" & articleID
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
         myCmd.Parameters.Add("@bc_id", CInt(ddl_bigclass.SelectedValue))
         ' Reads the raw posted value instead of the control, because the small class options are
         ' rebuilt in the browser and the server-side list may not hold the chosen item.
         myCmd.Parameters.Add("@sc_id", CInt(Request.Item("ddl_smallclass")))
         ' Title, author, keyword, source and content are saved HTML-encoded, so these columns hold
-        ' encoded text.
+        ' encoded text; BindArticleData decodes them for editing.
         myCmd.Parameters.Add("@title", Server.HtmlEncode(txt_title.Text))
         myCmd.Parameters.Add("@author", Server.HtmlEncode(txt_author.Text))
         myCmd.Parameters.Add("@keyword", Server.HtmlEncode(txt_keyword.Text))
@@ -171,8 +175,12 @@ Public Class Admin_edit_article
         myCmd.Parameters.Add("@picture", Request.Item("txt_uploadIMG").ToString)
         ' Overwrites add_date with the time of this edit, stored as a string.
         myCmd.Parameters.Add("@add_date", Now.ToString)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
         Response.Write("<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN"">")
         Response.Write("<HTML>")
         Response.Write("	<HEAD>")

@@ -175,7 +175,7 @@ Public Class Admin_manage_class
             myConn = New OleDbConnection(connStr)
             myConn.Open()
             myCmd = New OleDbCommand(sqlstring, myConn)
-            myCmd.Parameters.Add("@bc_name", txt_bigclass.Text)
+            myCmd.Parameters.Add("@bc_name", Trim(txt_bigclass.Text))
             myCmd.Parameters.Add(New OleDbParameter("@bc_order", OleDbType.Integer))
             myCmd.Parameters("@bc_order").Value = aaa
             myCmd.ExecuteNonQuery()
@@ -203,7 +203,7 @@ Public Class Admin_manage_class
             myConn = New OleDbConnection(connStr)
             myConn.Open()
             myCmd = New OleDbCommand(sqlstring, myConn)
-            myCmd.Parameters.Add("@sc_name", txt_smallclass.Text)
+            myCmd.Parameters.Add("@sc_name", Trim(txt_smallclass.Text))
             myCmd.Parameters.Add(New OleDbParameter("@bc_id", OleDbType.Integer))
             myCmd.Parameters("@bc_id").Value = CInt(Session.Item("mybigclassID"))
             myCmd.Parameters.Add(New OleDbParameter("@sc_order", OleDbType.Integer))
@@ -230,7 +230,7 @@ Public Class Admin_manage_class
             End If
             Return CStr(myDR.Item(myName))
         Catch myErr As System.Data.OleDb.OleDbException
-            Return ""
+            Throw
         Finally
             ' Runs on every exit path, including the returns inside the Try.
             myConn.Close()
@@ -289,7 +289,7 @@ Public Class Admin_manage_class
         myCmd.Parameters("@sc_id").Value = CInt(e.CommandArgument)
         myCmd.ExecuteNonQuery()
         myConn.Close()
-        myDG1.EditItemIndex = -1
+        myDG2.EditItemIndex = -1
         BindSmallClassData(CInt(Session.Item("mybigclassID")))
     End Sub
 End Class

@@ -70,34 +70,37 @@ Public Class Admin_manage_article
         Dim WordCount As Integer
 
         If pager.CurrentPageIndex = 1 Then
-            If ArticleSearcher.SelectedClassValue = -1 Then
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 order by add_date DESC "
+            If SearchID = -1 Then
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 order by add_date DESC,articleID DESC "
             Else
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 and article.bc_id=" & CType(SearchID, String) & " order by add_date DESC "
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 and article.bc_id=" & CType(SearchID, String) & " order by add_date DESC,articleID DESC "
             End If
             WordCount = 1
         Else
-            If ArticleSearcher.SelectedClassValue = -1 Then
-                'add_date不能重复？否则的话不起作用.
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 order by add_date DESC)) and title like @word2 order by add_date DESC "
+            If SearchID = -1 Then
+                '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & CType(PageAfter, String) & " articleID from article where title like @word1 order by add_date DESC,articleID DESC)) and title like @word2 order by add_date DESC,articleID DESC "
             Else
-                'add_date不能重复？否则的话不起作用.
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where title like @word1 and bc_id=" & CType(SearchID, String) & " order by add_date DESC)) and title like @word2 and article.bc_id =" & CType(SearchID, String) & " order by add_date DESC "
+                '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
+                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & CType(PageAfter, String) & " articleID from article where title like @word1 and bc_id=" & CType(SearchID, String) & " order by add_date DESC,articleID DESC)) and title like @word2 and article.bc_id =" & CType(SearchID, String) & " order by add_date DESC,articleID DESC "
             End If
             WordCount = 2
         End If
 
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)
         Dim i As Integer
         For i = 1 To WordCount
             myCmd.Parameters.Add(New OleDbParameter("@word" & i.ToString, OleDbType.VarWChar))
             myCmd.Parameters.Item("@word" & i.ToString).Value = "%" & SearchWord & "%"
         Next
-        myDG1.DataSource = myCmd.ExecuteReader()
-        myDG1.DataBind()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myDG1.DataSource = myCmd.ExecuteReader()
+            myDG1.DataBind()
+        Finally
+            myConn.Close()
+        End Try
 
         '显示分页信息
         pager.CustomInfoText = "共<font color=blue><b>" & pager.RecordCount.ToString & "</b></font>个记录"
@@ -115,18 +118,21 @@ Public Class Admin_manage_article
         PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
 
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) order by add_date DESC "
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) order by add_date DESC,articleID DESC "
         Else
-            'add_date不能重复？否则的话不起作用.
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where add_date not in (select top " & CType(PageAfter, String) & " add_date from article order by add_date DESC) order by add_date DESC "
+            '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where articleID not in (select top " & CType(PageAfter, String) & " articleID from article order by add_date DESC,articleID DESC) order by add_date DESC,articleID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)
-        myDG1.DataSource = myCmd.ExecuteReader()
-        myDG1.DataBind()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myDG1.DataSource = myCmd.ExecuteReader()
+            myDG1.DataBind()
+        Finally
+            myConn.Close()
+        End Try
 
         '显示分页信息
         pager.CustomInfoText = "共<font color=blue><b>" & pager.RecordCount.ToString & "</b></font>个记录"
@@ -144,18 +150,21 @@ Public Class Admin_manage_article
         PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
 
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC "
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC,articleID DESC "
         Else
-            'add_date不能重复？否则的话不起作用.
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (add_date not in (select top " & CType(PageAfter, String) & " add_date from article where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC)) and article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC "
+            '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
+            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & CType(PageAfter, String) & " articleID from article where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC,articleID DESC)) and article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC,articleID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)
-        myDG1.DataSource = myCmd.ExecuteReader()
-        myDG1.DataBind()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myDG1.DataSource = myCmd.ExecuteReader()
+            myDG1.DataBind()
+        Finally
+            myConn.Close()
+        End Try
 
         '显示分页信息
         pager.CustomInfoText = "共<font color=blue><b>" & pager.RecordCount.ToString & "</b></font>个记录"
@@ -181,16 +190,19 @@ Public Class Admin_manage_article
         SqlString = "select Count(*) as theCount from article"
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
-        myConn.Open()
         Dim theCount As Double
-        theCount = CType(myCmd.ExecuteScalar, Double)
-        myConn.Close()
+        myConn.Open()
+        Try
+            theCount = CType(myCmd.ExecuteScalar, Double)
+        Finally
+            myConn.Close()
+        End Try
         Return CType(Math.Ceiling(theCount), Integer)
     End Function
 
     '文章搜索
     Public Function getPageCount(ByVal SearchID As Integer, ByVal SearchWord As String) As Integer
-        If ArticleSearcher.SelectedClassValue = -1 Then
+        If SearchID = -1 Then
             SqlString = "select Count(*) as theCount from article where title like @word1"
         Else
             SqlString = "select Count(*) as theCount from article where title like @word1 and bc_id=" & CType(SearchID, String)
@@ -199,10 +211,13 @@ Public Class Admin_manage_article
         myCmd = New OleDbCommand(SqlString, myConn)
         myCmd.Parameters.Add(New OleDbParameter("@word1", OleDbType.VarWChar))
         myCmd.Parameters.Item("@word1").Value = "%" & SearchWord & "%"
-        myConn.Open()
         Dim theCount As Double
-        theCount = CType(myCmd.ExecuteScalar, Double)
-        myConn.Close()
+        myConn.Open()
+        Try
+            theCount = CType(myCmd.ExecuteScalar, Double)
+        Finally
+            myConn.Close()
+        End Try
         Return CType(Math.Ceiling(theCount), Integer)
     End Function
 
@@ -211,10 +226,13 @@ Public Class Admin_manage_article
         SqlString = "select Count(*) as theCount from article where " & classType & "=" & CType(ClassID, String)
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
-        myConn.Open()
         Dim theCount As Double
-        theCount = CType(myCmd.ExecuteScalar, Double)
-        myConn.Close()
+        myConn.Open()
+        Try
+            theCount = CType(myCmd.ExecuteScalar, Double)
+        Finally
+            myConn.Close()
+        End Try
         Return CType(Math.Ceiling(theCount), Integer)
     End Function
 
@@ -235,30 +253,44 @@ Public Class Admin_manage_article
         SqlString = "Delete from Article where articleID=@articleID"
 
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)
         myCmd.Parameters.Add(New OleDbParameter("@articleID", OleDbType.Integer))
         myCmd.Parameters.Item("@articleID").Value = CType(e.CommandArgument, Integer)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
-        BindData()
+        '按删除前的列表（全部文章、搜索结果或类别）重新计数并绑定
+        If CType(Me.ViewState("currentclass"), Integer) = 0 Then
+            pager.RecordCount = getPageCount()
+        ElseIf CType(Me.ViewState("currentclass"), Integer) = 10 Then
+            pager.RecordCount = getPageCount(CType(Me.ViewState("searchid"), Integer), CType(Me.ViewState("searchword"), String))
+        Else
+            pager.RecordCount = getPageCount(CType(Me.ViewState("currentclassfield"), String), CType(Me.ViewState("classID"), Integer))
+        End If
+        ChangePage(s, New Wuqi.Webdiyer.PageChangedEventArgs(pager.CurrentPageIndex))
     End Sub
 
     '获取某个大类的id
     Function getClassID(ByVal ClassTable As String, ByVal ClassIDField As String, ByVal ClassNameField As String, ByVal ClassName As String) As Integer
         SqlString = "select " & ClassIDField & " from " & ClassTable & " where " & ClassNameField & "=@ClassName"
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)
         myCmd.Parameters.Add(New OleDbParameter("@ClassName", OleDbType.VarWChar))
         myCmd.Parameters.Item("@ClassName").Value = ClassName
-        myDR = myCmd.ExecuteReader
-        myDR.Read()
         Dim ClassID As Integer
-        ClassID = CType(myDR.Item(ClassIDField), Integer)
-        myDR.Close()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myDR = myCmd.ExecuteReader
+            myDR.Read()
+            ClassID = CType(myDR.Item(ClassIDField), Integer)
+            myDR.Close()
+        Finally
+            myConn.Close()
+        End Try
         Return ClassID
     End Function
 

@@ -89,17 +89,21 @@ Public Class ProductOrder
 
         myConn = New OleDb.OleDbConnection(connStr)
         myConn.Open()
+        Try
+            myCmd = New OleDb.OleDbCommand(sqlString, myConn)
+            myDR = myCmd.ExecuteReader
+            ' A ProductID with no matching row leaves the labels empty and hides the order form.
+            If myDR.Read() Then
+                Me.lbl_ProductName.Text = CType(myDR("ProductName"), String)
+                Me.lbl_ProductVipPrice.Text = CType(myDR("ProductVipPrice"), String)
+            Else
+                pnl1.Visible = False
+            End If
 
-        myCmd = New OleDb.OleDbCommand(sqlString, myConn)
-        myDR = myCmd.ExecuteReader
-        ' Read's result is not checked, so a ProductID with no matching row makes the next line
-        ' throw.
-        myDR.Read()
-        Me.lbl_ProductName.Text = CType(myDR("ProductName"), String)
-        Me.lbl_ProductVipPrice.Text = CType(myDR("ProductVipPrice"), String)
-
-        myDR.Close()
-        myConn.Close()
+            myDR.Close()
+        Finally
+            myConn.Close()
+        End Try
 
     End Sub
 
@@ -119,11 +123,12 @@ Public Class ProductOrder
         ' This reloads the price label from the database, so the price saved below comes from the
         ' Product row and not from posted view state.
         SetProductName()
+        ' No order is saved for a product that is not there.
+        If Not pnl1.Visible Then Exit Sub
 
         sqlString = "insert into ProductOrder (ProductOrderID,ProductID,OrderPersonName,OrderPersonEmail,OrderPersonOICQ,OrderPersonCompany,OrderPersonDomain,OrderPersonTel,OrderPersonAddress,OrderPersonRemark,ProductOrderPrice,UserID,IsOrderConformed,OrderAddDate) " & _
          "values (@ProductOrderID,@ProductID,@OrderPersonName,@OrderPersonEmail,@OrderPersonOICQ,@OrderPersonCompany,@OrderPersonDomain,@OrderPersonTel,@OrderPersonAddress,@OrderPersonRemark,@ProductOrderPrice,@UserID,@IsOrderConformed,@OrderAddDate)"
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
 
 
@@ -146,8 +151,12 @@ Public Class ProductOrder
         ' The date is stored as text in the server's culture format.
         myCmd.Parameters.Add("@OrderAddDate", Now.ToString)
 
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
 
 
 

@@ -78,7 +78,7 @@ Public Class UserRegister
 
     Sub btn_SaveAll(ByVal s As Object, ByVal e As System.EventArgs)
         connStr = System.Configuration.ConfigurationSettings.AppSettings("dbStr") & Server.MapPath(System.Configuration.ConfigurationSettings.AppSettings("dbPath"))
-        KillReName(Trim(txt_username.Text))          '判断名字是否被使用.
+        KillReName(Server.HtmlEncode(Trim(txt_username.Text)))          '判断名字是否被使用（与存入的编码后名字比较）.
         pnl1.Visible = False
         pnl2.Visible = True          '模板id为2,显示整个信息
     End Sub
@@ -87,9 +87,8 @@ Public Class UserRegister
         UserPasswordMD5 = HashPasswordForStoringInConfigFile(txt_password.Text, "MD5")
         sqlString = "insert into [User] (UserName,UserPassword,UserEmail,UserSex,UserCity,UserCode,UserTel,UserMobile,UserQQ,UserFax,UserAddress,UserDateAdd) values (@UserName,@UserPassword,@UserEmail,@UserSex,@UserCity,@UserCode,@UserTel,@UserMobile,@UserQQ,@UserFax,@UserAddress,@UserDateAdd)"
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(sqlString, myConn)
-        myCmd.Parameters.Add("@UserName", Server.HtmlEncode(txt_username.Text))
+        myCmd.Parameters.Add("@UserName", Server.HtmlEncode(Trim(txt_username.Text)))
         myCmd.Parameters.Add("@UserPassword", UserPasswordMD5)
         myCmd.Parameters.Add("@UserEmail", Server.HtmlEncode(txt_email.Text))
         myCmd.Parameters.Add("@UserSex", ddl_sex.SelectedValue)
@@ -101,8 +100,12 @@ Public Class UserRegister
         myCmd.Parameters.Add("@UserFax", Server.HtmlEncode(txt_fax.Text))
         myCmd.Parameters.Add("@UserAddress", Server.HtmlEncode(txt_address.Text))
         myCmd.Parameters.Add("@UserDateAdd", Now.ToString)
-        myCmd.ExecuteNonQuery()
-        myConn.Close()
+        myConn.Open()
+        Try
+            myCmd.ExecuteNonQuery()
+        Finally
+            myConn.Close()
+        End Try
     End Sub
 
     Sub KillReName(ByVal RegUserName As String)

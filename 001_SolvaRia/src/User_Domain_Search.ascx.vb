@@ -76,9 +76,8 @@ Public Class User_Domain_Search
                 ' A result of Nothing is treated as having no WHOIS server for this suffix.
                 Site = dns.dnscs(Domain, connStr)
                 If Site Is Nothing Then
-                    ' Uses = rather than &=, so this message replaces any results already listed
-                    ' for earlier suffixes.
-                    Me.lbl_Result.Text = "无法定位你需要查询域名的WHOIS服务器,请及时更新数据库!"
+                    ' Added to the results already listed for earlier suffixes.
+                    Me.lbl_Result.Text &= "无法定位你需要查询域名的WHOIS服务器,请及时更新数据库!<br>"
                 Else
                     ' Port 43 is the standard WHOIS port.
                     Dim _stringBuilder As StringBuilder = dns.dns(Site, Domain, 43)

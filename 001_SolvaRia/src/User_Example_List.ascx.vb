@@ -60,14 +60,17 @@ Public Class User_Example_List
         SqlString = "select TOP 20 Site_Name,Site_Intro,Site_Url from SiteExample order by Site_Add_Date DESC"
         ' Shows at most 20 sites, newest Site_Add_Date first.
         myConn = New OleDbConnection(connStr)
-        myConn.Open()
         myCmd = New OleDbCommand(SqlString, myConn)
         '定义一个dataReader
-        DL_Example.DataSource = myCmd.ExecuteReader()
-        ' The reader streams rows from the open connection, so DataBind has to finish before the
-        ' connection is closed.
-        DL_Example.DataBind()
-        myConn.Close()
+        myConn.Open()
+        Try
+            DL_Example.DataSource = myCmd.ExecuteReader()
+            ' The reader streams rows from the open connection, so DataBind has to finish before the
+            ' connection is closed.
+            DL_Example.DataBind()
+        Finally
+            myConn.Close()
+        End Try
     End Sub
 
 #End Region

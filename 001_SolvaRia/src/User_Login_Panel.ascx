@@ -9,7 +9,8 @@
 		<a href="UserRegister.aspx">注册</a>
 	</asp:Panel>
 	<asp:Panel id="pnl2" runat="server">
-		欢迎您，<%= Server.HtmlEncode(CStr(Session("UserName"))) %>！<br>
+		<%-- UserName is kept as saved, already HTML-encoded. --%>
+		欢迎您，<%= Session("UserName") %>！<br>
 		<uc1:User_Toolbar id="User_Toolbar1" runat="server"></uc1:User_Toolbar>
 	</asp:Panel>
 </div>

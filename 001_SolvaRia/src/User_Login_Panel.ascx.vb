@@ -75,8 +75,8 @@ Public Class User_Login_Panel
             myConn.Open()
             myCmd = New OleDbCommand(sqlString, myConn)
             ' OLE DB parameters are positional, so they must be added in the same order as the
-            ' placeholders in the query.
-            myCmd.Parameters.Add("@UserName", Trim(txt_username.Text))
+            ' placeholders in the query. The name is compared as registration stores it, encoded.
+            myCmd.Parameters.Add("@UserName", Server.HtmlEncode(Trim(txt_username.Text)))
             myCmd.Parameters.Add("@UserPassword", PasswordMD5)
             myDR = myCmd.ExecuteReader()
             ' Session UserID keeps the database value; the order list builds its queries from it.

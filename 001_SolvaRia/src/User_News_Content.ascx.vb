@@ -29,7 +29,7 @@ Public Class Web_News_Content
     Dim myConn As OleDbConnection
     Dim myCmd As OleDbCommand
     Dim myDR As OleDbDataReader
-    Shared Note_ID As Int16
+    Dim Note_ID As Int16
 #End Region
 
 #Region "属性定义"
@@ -56,18 +56,21 @@ Public Class Web_News_Content
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(sqlString, myConn)
         myCmd.Connection.Open()
-        myDR = myCmd.ExecuteReader()
-        ' Assumes the row exists: when no record has this Note_ID, the field lookups below throw.
-        myDR.Read()
-        lbl_title_b.Text = myDR("Note_Title").ToString()
-        lbl_title_s.Text = myDR("Note_Title").ToString()
-        lbl_content.Text = myDR("Note_Content").ToString()
-        ' Note_Add_Date must hold a date; the long date format follows the server's regional
-        ' settings.
-        lbl_date.Text = FormatDateTime(CType(myDR("Note_Add_Date"), DateTime), DateFormat.LongDate).ToString()
+        Try
+            myDR = myCmd.ExecuteReader()
+            ' Assumes the row exists: when no record has this Note_ID, the field lookups below throw.
+            myDR.Read()
+            lbl_title_b.Text = myDR("Note_Title").ToString()
+            lbl_title_s.Text = myDR("Note_Title").ToString()
+            lbl_content.Text = myDR("Note_Content").ToString()
+            ' Note_Add_Date must hold a date; the long date format follows the server's regional
+            ' settings.
+            lbl_date.Text = FormatDateTime(CType(myDR("Note_Add_Date"), DateTime), DateFormat.LongDate).ToString()
 
-        myDR.Close()
-        myCmd.Connection.Close()
+            myDR.Close()
+        Finally
+            myCmd.Connection.Close()
+        End Try
     End Sub
 
 #End Region

@@ -69,15 +69,15 @@ Public Class User_Order_List
         ' K is the number of rows before the current page: page 3 with PageSize 10 skips the first
         ' 20.
         K = (pager.CurrentPageIndex - 1) * pager.PageSize
-        ' Page 1 needs no skip. Later pages use OrderAddDate as the page key, so dates must be
-        ' distinct per user for no rows to be lost.
+        ' Page 1 needs no skip. Later pages skip the first K orders by OrderID, which also orders
+        ' orders of the same date, so no rows are lost.
         If pager.CurrentPageIndex = 1 Then
             SqlString = "SELECT TOP " & CStr(pager.PageSize) & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
-            "WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC "
+            "WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC "
         Else
             SqlString = "SELECT TOP " & CStr(pager.PageSize) & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
-            "WHERE OrderAddDate NOT IN (SELECT TOP " & CStr(K) & " OrderAddDate FROM ProductOrder WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC) " & _
-            "AND UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC "
+            "WHERE OrderID NOT IN (SELECT TOP " & CStr(K) & " OrderID FROM ProductOrder WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC) " & _
+            "AND UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -115,9 +115,13 @@ Public Class User_Order_List
         SqlString = "select Count(*) as theCount from ProductOrder WHERE UserID=" & Session("UserID")
         myConn = New OleDbConnection(connStr) '定义连接条件
         myCmd = New OleDbCommand(SqlString, myConn) '定义Sql语句
+        Dim ltc As Double '定义返回值类型
         myConn.Open()
-        Dim ltc As Double = CDbl(myCmd.ExecuteScalar()) '定义返回值类型
-        myConn.Close()
+        Try
+            ltc = CDbl(myCmd.ExecuteScalar())
+        Finally
+            myConn.Close()
+        End Try
         ' Ceiling of a whole count leaves it unchanged; the value returned is the number of
         ' orders, not of pages.
         Return CInt(Math.Ceiling(ltc)) '返回记录总数

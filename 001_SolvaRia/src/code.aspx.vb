@@ -43,7 +43,9 @@ Public Class codeGif
         vBitmap = New Bitmap(vRect, 20)
         vGraph = Graphics.FromImage(vBitmap)
 
-        vGraph.DrawString(VNum, New Font("Arial", 10), New SolidBrush(Color.Blue), 3, 3)
+        Using vFont As New Font("Arial", 10), vBrush As New SolidBrush(Color.Blue)
+            vGraph.DrawString(VNum, vFont, vBrush, 3, 3)
+        End Using
 
         '***************** 设置返回的文档类型为图象/PNG
         Dim mstream As System.IO.MemoryStream = New System.IO.MemoryStream
@@ -74,7 +76,7 @@ Public Class codeGif
         Dim buf(3) As Byte
         For i = 1 To VcodeNum
             rng.GetBytes(buf)
-            tmpValue = tmpValue & aryChars(CInt(BitConverter.ToUInt32(buf, 0) Mod 35UI))
+            tmpValue = tmpValue & aryChars(CInt(BitConverter.ToUInt32(buf, 0) Mod 36UI))
         Next
         Return tmpValue
     End Function

@@ -61,7 +61,8 @@ Public Class Admin_login
         '获得验证码
         myStr = CType(Session("VNum"), String)
 
-        Session.Abandon()
+        ' The code is taken out of the session, so each code serves one login attempt.
+        Session.Remove("VNum")
         Me.ViewState("myStr") = myStr
 
         'Button2控件的客户端脚本事件
@@ -81,7 +82,7 @@ Public Class Admin_login
 
     '自定义的过程
     Public Sub btn_login(ByVal s As Object, ByVal e As EventArgs)
-        If StrComp(txt_yzm.Text, CType(Me.ViewState("myStr"), String), CompareMethod.Text) <> 0 Then
+        If Len(CType(Me.ViewState("myStr"), String)) = 0 OrElse StrComp(txt_yzm.Text, CType(Me.ViewState("myStr"), String), CompareMethod.Text) <> 0 Then
             Response.Write("<script LANGUAGE='javascript'>alert('登录失败！验证码错误！');window.location='Admin_login.aspx';</script>")
             Exit Sub
         End If
@@ -101,7 +102,7 @@ Public Class Admin_login
 
             myCmd = New OleDbCommand(SqlString, myConn)
             myCmd.Parameters.Add(New OleDbParameter("@admin", OleDbType.VarWChar))
-            myCmd.Parameters.Item("@admin").Value = txt_Username.Text
+            myCmd.Parameters.Item("@admin").Value = Server.HtmlEncode(txt_Username.Text)
             myCmd.Parameters.Add(New OleDbParameter("@password", OleDbType.VarWChar))
             myCmd.Parameters.Item("@password").Value = sPassword
             myDR = myCmd.ExecuteReader

@@ -34,13 +34,13 @@ Public Class AspNetComOperateClass
     Public Shared Sub jumppage(ByVal dg As DataGrid)
 
         ' Acts only on the last page, using PageCount from the last bind. For example, PageCount 5
-        ' at index 4 moves to index 3.
+        ' at index 4 moves to index 3 when that page held its only row.
         If dg.CurrentPageIndex = dg.PageCount - 1 Then
             If dg.CurrentPageIndex = 0 Then
                 dg.CurrentPageIndex = dg.PageCount - 1
             Else
                 Dim page_index As Integer
-                If dg.Items.Count Mod dg.PageSize = 1 And dg.PageSize = 1 Then
+                If dg.Items.Count Mod dg.PageSize = 1 Or dg.PageSize = 1 Then
                     page_index = 2
                 Else
                     page_index = 1
@@ -101,7 +101,6 @@ Public Class AspNetComOperateClass
         city_list.Add("香港")
         city_list.Add("澳门")
         city_list.Add("台湾")
-        city_list.Add("香港")
         city_list.Add("国外")
         getCity = city_list
     End Function
