@@ -66,12 +66,13 @@ Public Class Admin_Note_Edit
             ''输出流位置到第一条
             myDR = myCmd.ExecuteReader()
             ''读取第一行
-            myDR.Read()
+            If myDR.Read() Then
 
-            ''textbox.text改变显示内容
-            txt_note_title.Text = Server.HtmlDecode(myDR("Note_Title").ToString())
-            ''注意数据库里写的缩写：Note_Content!!!
-            txt_note_content.Text = Server.HtmlDecode(myDR("Note_Content").ToString())
+                ''textbox.text改变显示内容
+                txt_note_title.Text = Server.HtmlDecode(myDR("Note_Title").ToString())
+                ''注意数据库里写的缩写：Note_Content!!!
+                txt_note_content.Text = Server.HtmlDecode(myDR("Note_Content").ToString())
+            End If
             ''关闭，关闭。
             myDR.Close()
         Finally

@@ -57,24 +57,24 @@ Public Class Admin_Order_View
         myCmd.Connection.Open()
         Try
             myDR = myCmd.ExecuteReader()
-            ' The result of Read is not checked. If no order matches, the field reads below throw.
-            myDR.Read()
-            lbl_ProductOrderID.Text = myDR("ProductOrderID").ToString
-            lbl_ProductName.Text = myDR("ProductName").ToString
-            lbl_ProductVipPrice.Text = myDR("ProductVipPrice").ToString
-            ' Fields entered by the customer are HTML-encoded before display. Product and order fields
-            ' above are shown as stored.
-            lbl_OrderPersonName.Text = Server.HtmlEncode(myDR("OrderPersonName").ToString)
-            lbl_OrderPersonEmail.Text = Server.HtmlEncode(myDR("OrderPersonEmail").ToString)
-            lbl_OrderPersonOicq.Text = Server.HtmlEncode(myDR("OrderPersonOICQ").ToString)
-            lbl_OrderPersonCompany.Text = Server.HtmlEncode(myDR("OrderPersonCompany").ToString)
-            lbl_OrderPersonDomain.Text = Server.HtmlEncode(myDR("OrderPersonDomain").ToString)
-            lbl_OrderPersonTel.Text = Server.HtmlEncode(myDR("OrderPersonTel").ToString)
-            lbl_OrderPersonAddress.Text = Server.HtmlEncode(myDR("OrderPersonAddress").ToString)
-            ' Decoding first keeps a remark that was stored already encoded from showing doubled
-            ' entities such as &amp;lt;.
-            lbl_OrderPersonRemark.Text = Server.HtmlEncode(Server.HtmlDecode(myDR("OrderPersonRemark").ToString))
-            lbl_OrderAddDate.Text = myDR("OrderAddDate").ToString
+            If myDR.Read() Then
+                lbl_ProductOrderID.Text = myDR("ProductOrderID").ToString
+                lbl_ProductName.Text = myDR("ProductName").ToString
+                lbl_ProductVipPrice.Text = myDR("ProductVipPrice").ToString
+                ' Fields entered by the customer are HTML-encoded before display. Product and order fields
+                ' above are shown as stored.
+                lbl_OrderPersonName.Text = Server.HtmlEncode(myDR("OrderPersonName").ToString)
+                lbl_OrderPersonEmail.Text = Server.HtmlEncode(myDR("OrderPersonEmail").ToString)
+                lbl_OrderPersonOicq.Text = Server.HtmlEncode(myDR("OrderPersonOICQ").ToString)
+                lbl_OrderPersonCompany.Text = Server.HtmlEncode(myDR("OrderPersonCompany").ToString)
+                lbl_OrderPersonDomain.Text = Server.HtmlEncode(myDR("OrderPersonDomain").ToString)
+                lbl_OrderPersonTel.Text = Server.HtmlEncode(myDR("OrderPersonTel").ToString)
+                lbl_OrderPersonAddress.Text = Server.HtmlEncode(myDR("OrderPersonAddress").ToString)
+                ' Decoding first keeps a remark that was stored already encoded from showing doubled
+                ' entities such as &amp;lt;.
+                lbl_OrderPersonRemark.Text = Server.HtmlEncode(Server.HtmlDecode(myDR("OrderPersonRemark").ToString))
+                lbl_OrderAddDate.Text = myDR("OrderAddDate").ToString
+            End If
             myDR.Close()
         Finally
             myCmd.Connection.Close()

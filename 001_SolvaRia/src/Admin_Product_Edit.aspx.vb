@@ -77,17 +77,17 @@ Public Class Admin_Product_Edit
         myCmd.Connection.Open()
         Try
             myDR = myCmd.ExecuteReader()
-            ' A ProductID with no matching row makes the reads below throw.
-            myDR.Read()
-            Me.DDL_Category.SelectedValue = CStr(myDR("ProductCategoryID"))
-            ' CStr throws on a null column. Only the picture uses ToString, so a null picture shows as
-            ' empty.
-            Me.txt_Pro_Name.Text = CStr(myDR("ProductName"))
-            Me.txt_Pro_P.Text = CStr(myDR("ProductPrice"))
-            Me.txt_Pro_VP.Text = CStr(myDR("ProductVipPrice"))
-            Me.txt_Pro_Num.Text = CStr(myDR("ProductNumericID"))
-            Me.txt_Pro_Intro.Text = CStr(myDR("ProductContent"))
-            Me.txt_Pro_Pic.Text = myDR("ProductPicture").ToString()
+            If myDR.Read() Then
+                Me.DDL_Category.SelectedValue = CStr(myDR("ProductCategoryID"))
+                ' CStr throws on a null column. Only the picture uses ToString, so a null picture shows as
+                ' empty.
+                Me.txt_Pro_Name.Text = CStr(myDR("ProductName"))
+                Me.txt_Pro_P.Text = CStr(myDR("ProductPrice"))
+                Me.txt_Pro_VP.Text = CStr(myDR("ProductVipPrice"))
+                Me.txt_Pro_Num.Text = CStr(myDR("ProductNumericID"))
+                Me.txt_Pro_Intro.Text = CStr(myDR("ProductContent"))
+                Me.txt_Pro_Pic.Text = myDR("ProductPicture").ToString()
+            End If
             myDR.Close()
         Finally
             myCmd.Connection.Close()

@@ -73,19 +73,19 @@ Public Class Admin_User_Edit
         myCmd.Connection.Open()
         Try
             myDR = myCmd.ExecuteReader
-            ' If no row matches, Read returns False and the Item calls below throw. Text saved
-            ' HTML-encoded is decoded for the text boxes, so a save encodes it only once.
-            myDR.Read()
-            txt_username.Text = Server.HtmlDecode(myDR.Item("UserName").ToString)
-            txt_email.Text = Server.HtmlDecode(myDR.Item("UserEmail").ToString)
-            ddl_sex.SelectedValue = myDR.Item("UserSex").ToString
-            ddl_city.SelectedValue = myDR.Item("UserCity").ToString
-            txt_code.Text = Server.HtmlDecode(myDR.Item("UserCode").ToString)
-            txt_tel.Text = Server.HtmlDecode(myDR.Item("UserTel").ToString)
-            txt_mobile.Text = Server.HtmlDecode(myDR.Item("UserMobile").ToString)
-            txt_oicq.Text = Server.HtmlDecode(myDR.Item("UserQQ").ToString)
-            txt_fax.Text = Server.HtmlDecode(myDR.Item("UserFax").ToString)
-            txt_address.Text = Server.HtmlDecode(myDR.Item("UserAddress").ToString)
+            ' Text saved HTML-encoded is decoded for the text boxes, so a save encodes it only once.
+            If myDR.Read() Then
+                txt_username.Text = Server.HtmlDecode(myDR.Item("UserName").ToString)
+                txt_email.Text = Server.HtmlDecode(myDR.Item("UserEmail").ToString)
+                ddl_sex.SelectedValue = myDR.Item("UserSex").ToString
+                ddl_city.SelectedValue = myDR.Item("UserCity").ToString
+                txt_code.Text = Server.HtmlDecode(myDR.Item("UserCode").ToString)
+                txt_tel.Text = Server.HtmlDecode(myDR.Item("UserTel").ToString)
+                txt_mobile.Text = Server.HtmlDecode(myDR.Item("UserMobile").ToString)
+                txt_oicq.Text = Server.HtmlDecode(myDR.Item("UserQQ").ToString)
+                txt_fax.Text = Server.HtmlDecode(myDR.Item("UserFax").ToString)
+                txt_address.Text = Server.HtmlDecode(myDR.Item("UserAddress").ToString)
+            End If
             myDR.Close()
         Finally
             myCmd.Connection.Close()

@@ -58,14 +58,14 @@ Public Class Web_News_Content
         myCmd.Connection.Open()
         Try
             myDR = myCmd.ExecuteReader()
-            ' Assumes the row exists: when no record has this Note_ID, the field lookups below throw.
-            myDR.Read()
-            lbl_title_b.Text = myDR("Note_Title").ToString()
-            lbl_title_s.Text = myDR("Note_Title").ToString()
-            lbl_content.Text = myDR("Note_Content").ToString()
-            ' Note_Add_Date must hold a date; the long date format follows the server's regional
-            ' settings.
-            lbl_date.Text = FormatDateTime(CType(myDR("Note_Add_Date"), DateTime), DateFormat.LongDate).ToString()
+            If myDR.Read() Then
+                lbl_title_b.Text = myDR("Note_Title").ToString()
+                lbl_title_s.Text = myDR("Note_Title").ToString()
+                lbl_content.Text = myDR("Note_Content").ToString()
+                ' Note_Add_Date must hold a date; the long date format follows the server's regional
+                ' settings.
+                lbl_date.Text = FormatDateTime(CType(myDR("Note_Add_Date"), DateTime), DateFormat.LongDate).ToString()
+            End If
 
             myDR.Close()
         Finally
