@@ -50,8 +50,6 @@ Public Class Admin_Admin_Manage
 #Region "-----自定义方法-----"
     Sub BindData()
         pager.RecordCount = getPageCount()
-        Dim Begin1 As Int32 = (pager.RecordCount - pager.CurrentPageIndex * pager.PageSize)
-        Dim End1 As Int32 = (Begin1 + pager.PageSize)
         Dim cPage As Integer
         cPage = (pager.CurrentPageIndex - 1) * pager.PageSize
         If pager.CurrentPageIndex = 1 Then
@@ -92,7 +90,6 @@ Public Class Admin_Admin_Manage
 
         If e.Item.ItemType <> ListItemType.Header AndAlso e.Item.ItemType <> ListItemType.Footer Then
             Dim lbDel As LinkButton = CType(e.Item.Cells(3).Controls(1), LinkButton) 'CType必需，否则无法转换
-            Dim ID As String = lbDel.ClientID
             lbDel.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
@@ -113,7 +110,7 @@ Public Class Admin_Admin_Manage
 
 #Region "自定义函数"
     Function getAddDate(ByVal myDate As Date, ByVal DateType As Integer) As String
-        Return COC.getAddDate(myDate, DateType)
+        Return CommonOperateClass.getAddDate(myDate, DateType)
     End Function
 
 #End Region

@@ -66,9 +66,6 @@ Public Class Admin_Note_Manage
 
         ' Later pages skip the newest (CurrentPageIndex - 1) * PageSize notes by Note_ID with
         ' NOT IN, e.g. page 4 at size 10 skips 30; Note_ID orders notes of the same date.
-        Dim thisPageCount As Integer = Me.pager.RecordCount - Me.pager.CurrentPageIndex * Me.pager.PageSize
-        ''计算当前有多少行(就是还有多少行，虽然没有循环，但是能计算出当前的)
-        Dim nowPageCount As Integer = thisPageCount + Me.pager.PageSize
         ''计算当前页之前有多少行（就是上一页的所有行数)
         Dim nowRowCount As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
@@ -124,8 +121,7 @@ Public Class Admin_Note_Manage
         If e.Item.ItemType <> ListItemType.Header AndAlso e.Item.ItemType <> ListItemType.Footer Then
             ' The delete LinkButton sits in cell 4 after one other control. Changing the grid's
             ' columns or that template breaks this cast.
-            Dim lb As LinkButton = CType(CType(e.Item.Cells(4), TableCell).Controls(1), LinkButton)
-            Dim sId As String = lb.ClientID
+            Dim lb As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
             ''在前台删除的时候要弹出消息,Attributes是什么意思.应该是属性
             lb.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If

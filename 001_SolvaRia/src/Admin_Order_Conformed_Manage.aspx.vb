@@ -65,11 +65,7 @@ Public Class Admin_Order_Conformed_Manage
         Me.pager.RecordCount = getPageCount()
 
         ' Pages after the first exclude the newest (CurrentPageIndex - 1) * PageSize orders, so
-        ' page 2 at size 10 excludes 10. This value is the rows left after the current page: 25
-        ' rows on page 2 leaves 5.
-        Dim thisPageCount As Integer = Me.pager.RecordCount - Me.pager.CurrentPageIndex * Me.pager.PageSize
-        ''计算当前有多少行(就是还有多少行，虽然没有循环，但是能计算出当前的)
-        Dim nowPageCount As Integer = thisPageCount + Me.pager.PageSize
+        ' page 2 at size 10 excludes 10.
         ''计算当前页之前有多少行（就是上一页的所有行数)
         Dim nowRowCount As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
@@ -135,8 +131,7 @@ Public Class Admin_Order_Conformed_Manage
         If e.Item.ItemType <> ListItemType.Header AndAlso e.Item.ItemType <> ListItemType.Footer Then
             ' Index 8 is the ninth cell. Controls(1) expects one control ahead of the LinkButton
             ' in that cell's template.
-            Dim lb As LinkButton = CType(CType(e.Item.Cells(8), TableCell).Controls(1), LinkButton)
-            Dim sId As String = lb.ClientID
+            Dim lb As LinkButton = CType(e.Item.Cells(8).Controls(1), LinkButton)
             ''在前台删除的时候要弹出消息,Attributes是什么意思.应该是属性
             lb.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If

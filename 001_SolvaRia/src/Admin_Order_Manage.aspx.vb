@@ -65,11 +65,7 @@ Public Class Admin_Order_Manage
         Me.pager.RecordCount = getPageCount()
 
         ' Page 1 is a plain TOP query. Later pages drop the newest (CurrentPageIndex - 1) *
-        ' PageSize orders by OrderID, so page 3 at size 10 skips 20. This value is the rows left
-        ' after the current page: 23 rows on page 2 leaves 3.
-        Dim thisPageCount As Integer = Me.pager.RecordCount - Me.pager.CurrentPageIndex * Me.pager.PageSize
-        ''计算当前有多少行(就是还有多少行，虽然没有循环，但是能计算出当前的)
-        Dim nowPageCount As Integer = thisPageCount + Me.pager.PageSize
+        ' PageSize orders by OrderID, so page 3 at size 10 skips 20.
         ''计算当前页之前有多少行（就是上一页的所有行数)
         Dim nowRowCount As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
@@ -134,8 +130,7 @@ Public Class Admin_Order_Manage
             ' Cell 8 and Controls(1) follow the column order and template in the markup; moving
             ' either breaks this cast. Cancel in the confirm stops the postback, so lb_del does
             ' not run.
-            Dim lb As LinkButton = CType(CType(e.Item.Cells(8), TableCell).Controls(1), LinkButton)
-            Dim sId As String = lb.ClientID
+            Dim lb As LinkButton = CType(e.Item.Cells(8).Controls(1), LinkButton)
             ''在前台删除的时候要弹出消息,Attributes是什么意思.应该是属性
             lb.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If

@@ -100,12 +100,10 @@ Public Class Admin_Product_Category
     End Sub
 
     Sub myDG1ItemDataBound(ByVal s As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs)
-        Dim theID As String
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             ' The delete LinkButton is taken as the second control of the fifth cell. Moving that
             ' column or changing its template breaks this cast.
-            Dim cellDG1 As LinkButton = CType(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(4).Controls(1), LinkButton)
-            theID = cellDG1.ClientID
+            Dim cellDG1 As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
             cellDG1.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
@@ -128,7 +126,7 @@ Public Class Admin_Product_Category
 
     '插入大类
     Sub btn_addbigclass(ByVal s As Object, ByVal e As System.EventArgs)
-        If txt_bigclass.Text.ToString = "" Then
+        If txt_bigclass.Text = "" Then
             ' The alert followed by history.go(-1) sends the browser back to the form.
             Response.Write("<script LANGUAGE='javascript'>alert('类别名称不能为空！！');history.go(-1);</script>")
         ElseIf IsValid Then

@@ -120,14 +120,14 @@ Public Class Admin_Product_Edit
         ' Parameters bind by position, not by name, so names need not match (as with
         ' @ProductCotent), but the Add order must follow the placeholders in the SQL.
         ' @ProductAddDate stays last so the shorter statement still lines up.
-        myCmd.Parameters.Add("@ProductName", CStr(Me.txt_Pro_Name.Text))
-        myCmd.Parameters.Add("@ProductPrice", CStr(Me.txt_Pro_P.Text))
-        myCmd.Parameters.Add("@ProductVipPrice", CStr(Me.txt_Pro_VP.Text))
-        myCmd.Parameters.Add("@ProductNumericID", CStr(Me.txt_Pro_Num.Text))
-        myCmd.Parameters.Add("@ProductContent", CStr(Me.txt_Pro_Intro.Text))
-        myCmd.Parameters.Add("@ProductPicture", CStr(Me.txt_Pro_Pic.Text))
+        myCmd.Parameters.Add("@ProductName", Me.txt_Pro_Name.Text)
+        myCmd.Parameters.Add("@ProductPrice", Me.txt_Pro_P.Text)
+        myCmd.Parameters.Add("@ProductVipPrice", Me.txt_Pro_VP.Text)
+        myCmd.Parameters.Add("@ProductNumericID", Me.txt_Pro_Num.Text)
+        myCmd.Parameters.Add("@ProductContent", Me.txt_Pro_Intro.Text)
+        myCmd.Parameters.Add("@ProductPicture", Me.txt_Pro_Pic.Text)
         ' Throws if the list has no selected value.
-        myCmd.Parameters.Add("@ProductCategoryID", Short.Parse(CStr(Me.DDL_Category.SelectedValue)))
+        myCmd.Parameters.Add("@ProductCategoryID", Short.Parse(Me.DDL_Category.SelectedValue))
         ' The date is sent as text in the server's current culture format.
         myCmd.Parameters.Add("@ProductAddDate", Now.ToString())
         myConn.Open()

@@ -1,4 +1,3 @@
-Imports SolvaRia.DataClass
 Imports WPG = System.Web.UI.WebControls
 Imports Wuqi.Webdiyer
 Public Class Admin_Product_Manage
@@ -55,10 +54,6 @@ Public Class Admin_Product_Manage
     '包括：Product和ProductCategory两个表通过ProductCategoryID字段进行内连接，
     '      按照ProductAddDate字段降序查询
     Public Sub BindData()
-        '计算sql语句中top数值
-        Dim iTemp As Integer = pager.RecordCount - pager.CurrentPageIndex * pager.PageSize
-        Dim iTake As Integer = iTemp + pager.PageSize
-
         '用当前页计算j值
         Dim j As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
 
@@ -89,10 +84,6 @@ Public Class Admin_Product_Manage
     End Sub
 
     Public Sub BindDataDetail(ByVal classType As String, ByVal ClassID As Integer)
-        '计算sql语句中top数值
-        Dim iTemp As Integer = pager.RecordCount - pager.CurrentPageIndex * pager.PageSize
-        Dim iTake As Integer = iTemp + pager.PageSize
-
         '用当前页计算j值
         Dim j As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
 
@@ -132,7 +123,6 @@ Public Class Admin_Product_Manage
             ' page.
             BindDataDetail(Me.ViewState("currentclassfield"), Me.ViewState("classID"))
         End If
-        Return
     End Sub
 
     '返回分页时需要的记录总数
@@ -171,8 +161,7 @@ Public Class Admin_Product_Manage
         If e.Item.ItemType <> WPG.ListItemType.Header AndAlso e.Item.ItemType <> WPG.ListItemType.Footer Then
             ' Depends on the grid layout: the delete LinkButton must be the second control in the
             ' seventh cell. Moving the column or its contents makes this cast fail on every row.
-            Dim lb_del As WPG.LinkButton = CType(CType(e.Item.Cells(6), WPG.TableCell).Controls(1), WPG.LinkButton)
-            Dim strScript As String = lb_del.ClientID
+            Dim lb_del As WPG.LinkButton = CType(e.Item.Cells(6).Controls(1), WPG.LinkButton)
             ' If the confirm dialog returns false, the click is cancelled, so no postback and no
             ' delete happen.
             lb_del.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")

@@ -45,10 +45,7 @@ Public Class Admin_SiteInfo_Manage
     Sub BindData()
 
         pager.RecordCount = getPageCount()
-        Dim j As Integer = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
-        Dim m As Integer = j + pager.PageSize
         Dim n As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
-        Dim p As Integer
         If pager.CurrentPageIndex = 1 Then
             SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample order by Site_Add_Date DESC,Site_ID DESC "
         Else
@@ -81,7 +78,6 @@ Public Class Admin_SiteInfo_Manage
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             Dim obj As System.Web.UI.WebControls.LinkButton
             obj = CType(e.Item.Cells(4).Controls(1), LinkButton)
-            Dim objID As String = obj.ClientID
             obj.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub

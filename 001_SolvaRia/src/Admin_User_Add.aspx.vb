@@ -49,7 +49,6 @@ Public Class Admin_User_Add
             ddl_city.DataBind()
 
         End If
-        Dim ua As NetComOperate.AspNetComOperateClass
     End Sub
     Sub btn_SaveAll(ByVal s As Object, ByVal e As EventArgs)
         connStr = ConfigurationSettings.AppSettings("dbStr") & Server.MapPath(ConfigurationSettings.AppSettings("dbPath"))

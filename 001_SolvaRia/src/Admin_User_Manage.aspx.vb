@@ -50,11 +50,7 @@ Public Class Admin_User_Manage
         ' RecordCount is set first because the pager works out PageCount from RecordCount and
         ' PageSize, and the info text below reads that value.
         pager.RecordCount = getPageCount()
-        Dim TopData As Integer
-        Dim TopRecord As Integer
         Dim CountPage As Integer
-        TopRecord = pager.RecordCount - pager.CurrentPageIndex * pager.PageSize
-        TopData = TopRecord + pager.PageSize
         ' This is the number of rows to skip before the current page. For example, page 3 with a
         ' page size of 10 skips 20 rows.
         CountPage = (pager.CurrentPageIndex - 1) * pager.PageSize
@@ -98,8 +94,7 @@ Public Class Admin_User_Manage
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             ' This depends on the grid layout: the delete LinkButton is the second control in the
             ' eighth cell. If the confirm box is cancelled, the postback does not happen.
-            Dim dtID As LinkButton = CType(CType(e.Item, TableRow).Cells(7).Controls(1), LinkButton)
-            Dim DelClientID As String = dtID.ClientID
+            Dim dtID As LinkButton = CType(e.Item.Cells(7).Controls(1), LinkButton)
             dtID.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub

@@ -116,7 +116,6 @@ Public Class Admin_manage_class
             ' Expects the delete LinkButton to be the second control of the fifth cell; any other
             ' layout breaks the cast.
             Dim myLb1 As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
-            Dim ID As String = myLb1.ClientID
             ' If the user cancels the confirm box, the script returns false and no postback
             ' happens.
             myLb1.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
@@ -140,8 +139,6 @@ Public Class Admin_manage_class
     End Sub
 
     Sub ShowSmallClass(ByVal s As Object, ByVal e As DataGridCommandEventArgs)
-        Dim myID As String = CStr(e.CommandArgument)
-        Dim myCN As String = e.CommandName
         ' This handler receives every grid command. Edit, cancel and update are left to their own
         ' handlers.
         If e.CommandName = "Edit" Or e.CommandName = "Cancel" Or e.CommandName = "Update" Then
@@ -160,7 +157,7 @@ Public Class Admin_manage_class
     Sub btn_addbigclass(ByVal s As Object, ByVal e As System.EventArgs)
         ' Empty input is rejected before validation; history.go(-1) sends the browser back to the
         ' form.
-        If txt_bigclass.Text.ToString = "" Then
+        If txt_bigclass.Text = "" Then
             Response.Write("<script LANGUAGE='javascript'>alert('类别名称不能为空！！');history.go(-1);</script>")
             Exit Sub
         End If
@@ -187,7 +184,7 @@ Public Class Admin_manage_class
     End Sub
 
     Sub btn_addsmallclass(ByVal s As Object, ByVal e As System.EventArgs)
-        If txt_smallclass.Text.ToString = "" Then
+        If txt_smallclass.Text = "" Then
             Response.Write("<script LANGUAGE='javascript'>alert('类别名称不能为空！！');history.go(-1);</script>")
             Exit Sub
         End If
@@ -275,7 +272,6 @@ Public Class Admin_manage_class
             ' Same layout assumption as the big-class grid: the delete button is the second
             ' control in the fifth cell.
             Dim myLb1 As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
-            Dim ID As String = myLb1.ClientID
             myLb1.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub

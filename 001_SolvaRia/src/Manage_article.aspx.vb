@@ -33,7 +33,7 @@ Public Class Admin_manage_article
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        connStr = System.Configuration.ConfigurationSettings.AppSettings("dbStr") & Server.MapPath((System.Configuration.ConfigurationSettings.AppSettings("dbPath")))
+        connStr = System.Configuration.ConfigurationSettings.AppSettings("dbStr") & Server.MapPath(System.Configuration.ConfigurationSettings.AppSettings("dbPath"))
 
         If Not IsPostBack Then
             pager.RecordCount = getPageCount()
@@ -60,10 +60,6 @@ Public Class Admin_manage_article
     End Sub
 
     Public Sub BindSearchData(ByVal SearchID As Integer, ByVal SearchWord As String)
-        Dim innerCount As Integer
-        innerCount = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
-        Dim End1 As Integer
-        End1 = innerCount + pager.PageSize
         Dim PageAfter As Integer
         '存储PageAfter会使现在的记录无效
         PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
@@ -71,18 +67,18 @@ Public Class Admin_manage_article
 
         If pager.CurrentPageIndex = 1 Then
             If SearchID = -1 Then
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 order by add_date DESC,articleID DESC "
+                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 order by add_date DESC,articleID DESC "
             Else
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 and article.bc_id=" & CType(SearchID, String) & " order by add_date DESC,articleID DESC "
+                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where title like @word1 and article.bc_id=" & SearchID & " order by add_date DESC,articleID DESC "
             End If
             WordCount = 1
         Else
             If SearchID = -1 Then
                 '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & CType(PageAfter, String) & " articleID from article where title like @word1 order by add_date DESC,articleID DESC)) and title like @word2 order by add_date DESC,articleID DESC "
+                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & PageAfter & " articleID from article where title like @word1 order by add_date DESC,articleID DESC)) and title like @word2 order by add_date DESC,articleID DESC "
             Else
                 '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-                SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & CType(PageAfter, String) & " articleID from article where title like @word1 and bc_id=" & CType(SearchID, String) & " order by add_date DESC,articleID DESC)) and title like @word2 and article.bc_id =" & CType(SearchID, String) & " order by add_date DESC,articleID DESC "
+                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & PageAfter & " articleID from article where title like @word1 and bc_id=" & SearchID & " order by add_date DESC,articleID DESC)) and title like @word2 and article.bc_id =" & SearchID & " order by add_date DESC,articleID DESC "
             End If
             WordCount = 2
         End If
@@ -109,19 +105,15 @@ Public Class Admin_manage_article
     End Sub
 
     Public Sub BindData()
-        Dim innerCount As Integer
-        innerCount = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
-        Dim End1 As Integer
-        End1 = innerCount + pager.PageSize
         Dim PageAfter As Integer
         '存储PageAfter会使现在的记录无效
         PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
 
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) order by add_date DESC,articleID DESC "
+            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) order by add_date DESC,articleID DESC "
         Else
             '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where articleID not in (select top " & CType(PageAfter, String) & " articleID from article order by add_date DESC,articleID DESC) order by add_date DESC,articleID DESC "
+            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where articleID not in (select top " & PageAfter & " articleID from article order by add_date DESC,articleID DESC) order by add_date DESC,articleID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -141,19 +133,15 @@ Public Class Admin_manage_article
     End Sub
 
     Public Sub BindDataDetail(ByVal classType As String, ByVal ClassID As Integer)
-        Dim innerCount As Integer
-        innerCount = pager.RecordCount - (pager.CurrentPageIndex * pager.PageSize)
-        Dim End1 As Integer
-        End1 = innerCount + pager.PageSize
         Dim PageAfter As Integer
         '存储PageAfter会使现在的记录无效
         PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
 
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC,articleID DESC "
+            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC "
         Else
             '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-            SqlString = "select top " & CType(pager.PageSize, String) & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & CType(PageAfter, String) & " articleID from article where article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC,articleID DESC)) and article." & classType & "=" & CType(ClassID, String) & " order by add_date DESC,articleID DESC "
+            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & PageAfter & " articleID from article where article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC)) and article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -205,7 +193,7 @@ Public Class Admin_manage_article
         If SearchID = -1 Then
             SqlString = "select Count(*) as theCount from article where title like @word1"
         Else
-            SqlString = "select Count(*) as theCount from article where title like @word1 and bc_id=" & CType(SearchID, String)
+            SqlString = "select Count(*) as theCount from article where title like @word1 and bc_id=" & SearchID
         End If
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
@@ -223,7 +211,7 @@ Public Class Admin_manage_article
 
     '获取分页数目,重载
     Public Function getPageCount(ByVal classType As String, ByVal ClassID As Integer) As Integer
-        SqlString = "select Count(*) as theCount from article where " & classType & "=" & CType(ClassID, String)
+        SqlString = "select Count(*) as theCount from article where " & classType & "=" & ClassID
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
         Dim theCount As Double
@@ -239,10 +227,8 @@ Public Class Admin_manage_article
     '所属类别的变化
     Public Sub ItemDataBound(ByVal s As Object, ByVal e As DataGridItemEventArgs)
         Dim btn As LinkButton
-        Dim btnID As String
         If e.Item.ItemType <> ListItemType.Header AndAlso e.Item.ItemType <> ListItemType.Footer Then
-            btn = CType(CType(e.Item.Cells(7), TableCell).Controls(1), LinkButton)
-            btnID = btn.ClientID
+            btn = CType(e.Item.Cells(7).Controls(1), LinkButton)
             btn.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
@@ -298,7 +284,7 @@ Public Class Admin_manage_article
     Public Sub classShowDetail(ByVal s As Object, ByVal e As DataGridCommandEventArgs)
         Dim theID As Integer
         theID = CType(e.CommandArgument, Integer)
-        Select Case CType(e.CommandName, String)
+        Select Case e.CommandName
             Case "bigclass"
                 pager.RecordCount = getPageCount("bc_id", theID)
                 '显示文章文章

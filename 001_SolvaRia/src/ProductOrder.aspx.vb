@@ -85,7 +85,7 @@ Public Class ProductOrder
 
 
     Sub SetProductName()
-        sqlString = "SELECT ProductName,ProductVipPrice FROM Product WHERE ProductID=" & CStr(ProductID)
+        sqlString = "SELECT ProductName,ProductVipPrice FROM Product WHERE ProductID=" & ProductID
 
         myConn = New OleDb.OleDbConnection(connStr)
         myConn.Open()
@@ -171,7 +171,7 @@ Public Class ProductOrder
 
         ' The parts are joined without zero padding, so the length of this text varies with the
         ' time.
-        myTime = CStr(Now.Year & Now.Month & Now.Day & Now.Hour & Now.Minute & Now.Second)
+        myTime = Now.Year & Now.Month & Now.Day & Now.Hour & Now.Minute & Now.Second
         myRnd = CStr(RndNum(6))
 
         ' The ID is the time text followed by six random digits.

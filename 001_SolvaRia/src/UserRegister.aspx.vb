@@ -71,7 +71,6 @@ Public Class UserRegister
             ddl_city.DataBind()
         End If
         'Put user code to initialize the page here
-        Dim ua As NetComOperate.AspNetComOperateClass
     End Sub
 
 #Region "END user bussness"

@@ -64,7 +64,7 @@ Public Class Web_News_Content
                 lbl_content.Text = myDR("Note_Content").ToString()
                 ' Note_Add_Date must hold a date; the long date format follows the server's regional
                 ' settings.
-                lbl_date.Text = FormatDateTime(CType(myDR("Note_Add_Date"), DateTime), DateFormat.LongDate).ToString()
+                lbl_date.Text = FormatDateTime(CType(myDR("Note_Add_Date"), DateTime), DateFormat.LongDate)
             End If
 
             myDR.Close()

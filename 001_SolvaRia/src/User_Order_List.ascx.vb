@@ -61,10 +61,7 @@ Public Class User_Order_List
         ' Total orders for this user; the pager's PageCount follows from it, e.g. 23 orders at 10
         ' per page give 3 pages.
         pager.RecordCount = Me.getPageCount() '得到记录总数
-        Dim n As Integer = pager.RecordCount - pager.CurrentPageIndex * pager.PageSize
-        Dim M As Integer 'sql中top值
         Dim K As Integer 'sql中in值
-        M = n + pager.PageSize
 
         ' K is the number of rows before the current page: page 3 with PageSize 10 skips the first
         ' 20.
@@ -72,11 +69,11 @@ Public Class User_Order_List
         ' Page 1 needs no skip. Later pages skip the first K orders by OrderID, which also orders
         ' orders of the same date, so no rows are lost.
         If pager.CurrentPageIndex = 1 Then
-            SqlString = "SELECT TOP " & CStr(pager.PageSize) & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
+            SqlString = "SELECT TOP " & pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
             "WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC "
         Else
-            SqlString = "SELECT TOP " & CStr(pager.PageSize) & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
-            "WHERE OrderID NOT IN (SELECT TOP " & CStr(K) & " OrderID FROM ProductOrder WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC) " & _
+            SqlString = "SELECT TOP " & pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
+            "WHERE OrderID NOT IN (SELECT TOP " & K & " OrderID FROM ProductOrder WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC) " & _
             "AND UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 

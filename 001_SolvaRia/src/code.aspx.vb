@@ -39,7 +39,7 @@ Public Class codeGif
         Dim vBitmap As Bitmap   '画布容器
         Dim vGraph As Graphics  '画布
         ' The width is 12 pixels per character: 5 characters give a 60 by 20 bitmap.
-        vRect = Int(Len(VNum) * 12)
+        vRect = Len(VNum) * 12
         vBitmap = New Bitmap(vRect, 20)
         vGraph = Graphics.FromImage(vBitmap)
 

@@ -94,7 +94,7 @@ Public Class Admin_login
 
             '将用户的密码进行编密处理
             Dim sPassword As String
-            sPassword = CType(FormsAuthentication.HashPasswordForStoringInConfigFile(txt_Password.Text, "MD5"), String)
+            sPassword = FormsAuthentication.HashPasswordForStoringInConfigFile(txt_Password.Text, "MD5")
 
             myConn = New OleDbConnection(connStr)
             SqlString = "select * from [admin] where [admin]=@admin and [password]=@password"

@@ -54,10 +54,9 @@ Public Class AspNetClinetScriptClass
         Dim i As Int32
         Dim str_script As String
         str_script = "<script>" & vbCrLf
-        Dim str_Len = str_Ctl_Names.Length
         str_script = str_script & "function Reset(){" & vbCrLf
         ' An empty array gives a Reset that clears nothing and returns true.
-        For i = 0 To str_Len - 1
+        For i = 0 To str_Ctl_Names.Length - 1
             str_script += "document.forms[0]." & str_Ctl_Names(i) & ".value=''" & vbCrLf
         Next
         str_script = str_script & "return(true)" & vbCrLf
