@@ -49,13 +49,13 @@ Public Class Admin_Admin_Manage
 
 #Region "-----自定义方法-----"
     Sub BindData()
-        pager.RecordCount = getPageCount()
-        Dim cPage As Integer
-        cPage = (pager.CurrentPageIndex - 1) * pager.PageSize
+        pager.RecordCount = getRecordCount()
+        Dim rowsBefore As Integer
+        rowsBefore = (pager.CurrentPageIndex - 1) * pager.PageSize
         If pager.CurrentPageIndex = 1 Then
             SqlString = "SELECT TOP " & pager.PageSize & " Aid,[Admin],[Password] FROM [Admin] ORDER BY Aid DESC "
         Else
-            SqlString = "SELECT TOP " & pager.PageSize & " Aid,[Admin],[Password] FROM [Admin] WHERE Aid NOT IN (SELECT TOP " & cPage & " Aid FROM [Admin] ORDER BY Aid DESC) ORDER BY Aid DESC "
+            SqlString = "SELECT TOP " & pager.PageSize & " Aid,[Admin],[Password] FROM [Admin] WHERE Aid NOT IN (SELECT TOP " & rowsBefore & " Aid FROM [Admin] ORDER BY Aid DESC) ORDER BY Aid DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -76,7 +76,7 @@ Public Class Admin_Admin_Manage
         BindData()
     End Sub
 
-    Public Function getPageCount() As Integer
+    Public Function getRecordCount() As Integer
         SqlString = "select Count(*) as theCount from [Admin]"
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)

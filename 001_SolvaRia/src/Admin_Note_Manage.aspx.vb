@@ -62,12 +62,12 @@ Public Class Admin_Note_Manage
     ''初级绑定
     Sub BindData()
         ''总行数
-        Me.pager.RecordCount = getPageCount()
+        Me.pager.RecordCount = getRecordCount()
 
         ' Later pages skip the newest (CurrentPageIndex - 1) * PageSize notes by Note_ID with
         ' NOT IN, e.g. page 4 at size 10 skips 30; Note_ID orders notes of the same date.
         ''计算当前页之前有多少行（就是上一页的所有行数)
-        Dim nowRowCount As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
+        Dim rowsBefore As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
         If Me.pager.CurrentPageIndex = 1 Then
             ''格式：select 查什么 from 表 where 条件 order by 类型,
@@ -75,7 +75,7 @@ Public Class Admin_Note_Manage
 
         Else
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "select top " & Me.pager.PageSize & " Note_ID,Note_Title,Note_Add_Date from SiteNote where Note_ID not in (select top " & nowRowCount & " Note_ID from SiteNote order by Note_Add_Date DESC,Note_ID DESC) order by Note_Add_Date DESC,Note_ID DESC "
+            SqlString = "select top " & Me.pager.PageSize & " Note_ID,Note_Title,Note_Add_Date from SiteNote where Note_ID not in (select top " & rowsBefore & " Note_ID from SiteNote order by Note_Add_Date DESC,Note_ID DESC) order by Note_Add_Date DESC,Note_ID DESC "
         End If
 
         ''数据库连接赋值（库保存到connStr）
@@ -96,8 +96,8 @@ Public Class Admin_Note_Manage
         Me.pager.CustomInfoText += " 共<font color=blue><b>" & Me.pager.PageCount.ToString & "</b></font>页"
         Me.pager.CustomInfoText += " 第<font color=red><b>" & Me.pager.CurrentPageIndex.ToString & "</b></font>页"
     End Sub
-    ''获取页数，其实是获取共多少行.
-    Public Function getPageCount() As Integer
+    ''获取共多少行.
+    Public Function getRecordCount() As Integer
         ' No filter here, matching the unfiltered list query.
         SqlString = "select Count(*) as theCount from SiteNote"
         ''数据库连接赋值（库保存到connStr）

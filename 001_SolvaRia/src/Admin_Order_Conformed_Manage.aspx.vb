@@ -62,12 +62,12 @@ Public Class Admin_Order_Conformed_Manage
     ''初级绑定
     Sub BindData()
         ''总行数
-        Me.pager.RecordCount = getPageCount()
+        Me.pager.RecordCount = getRecordCount()
 
         ' Pages after the first exclude the newest (CurrentPageIndex - 1) * PageSize orders, so
         ' page 2 at size 10 excludes 10.
         ''计算当前页之前有多少行（就是上一页的所有行数)
-        Dim nowRowCount As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
+        Dim rowsBefore As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
         If Me.pager.CurrentPageIndex = 1 Then
             ''格式：select 查什么 from 表 where 条件 order by 类型,
@@ -75,7 +75,7 @@ Public Class Admin_Order_Conformed_Manage
 
         Else
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderID NOT IN (SELECT TOP " & nowRowCount & " OrderID FROM ProductOrder WHERE IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC) AND IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC "
+            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderID NOT IN (SELECT TOP " & rowsBefore & " OrderID FROM ProductOrder WHERE IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC) AND IsOrderConformed=TRUE ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 
         ''数据库连接赋值（库保存到connStr）
@@ -104,8 +104,8 @@ Public Class Admin_Order_Conformed_Manage
         ' Rebinding here runs the query for the new CurrentPageIndex.
         BindData()
     End Sub
-    ''获取页数，其实是获取共多少行.
-    Public Function getPageCount() As Integer
+    ''获取共多少行.
+    Public Function getRecordCount() As Integer
         ' The filter must stay equal to the list's IsOrderConformed=TRUE, or the page count and
         ' the rows disagree.
         SqlString = "select Count(*) as theCount from ProductOrder WHERE IsOrderConformed=TRUE"

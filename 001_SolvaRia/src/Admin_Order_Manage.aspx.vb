@@ -62,12 +62,12 @@ Public Class Admin_Order_Manage
     ''初级绑定
     Sub BindData()
         ''总行数
-        Me.pager.RecordCount = getPageCount()
+        Me.pager.RecordCount = getRecordCount()
 
         ' Page 1 is a plain TOP query. Later pages drop the newest (CurrentPageIndex - 1) *
         ' PageSize orders by OrderID, so page 3 at size 10 skips 20.
         ''计算当前页之前有多少行（就是上一页的所有行数)
-        Dim nowRowCount As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
+        Dim rowsBefore As Integer = (Me.pager.CurrentPageIndex - 1) * Me.pager.PageSize
         ''如果当前页等于第一页，则不用执行integer2之类的，没有的
         If Me.pager.CurrentPageIndex = 1 Then
             ''格式：select 查什么 from 表 where 条件 order by 类型,
@@ -75,7 +75,7 @@ Public Class Admin_Order_Manage
 
         Else
             ''格式：select 查什么 from 表 where 条件 order by 类型,
-            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderID NOT IN (SELECT TOP " & nowRowCount & " OrderID FROM ProductOrder WHERE IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC) AND IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC "
+            SqlString = "SELECT TOP " & Me.pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) WHERE OrderID NOT IN (SELECT TOP " & rowsBefore & " OrderID FROM ProductOrder WHERE IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC) AND IsOrderConformed=false ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 
         ''数据库连接赋值（库保存到connStr）
@@ -104,8 +104,8 @@ Public Class Admin_Order_Manage
         ' BindData reads CurrentPageIndex to build the query, so it must be set first.
         BindData()
     End Sub
-    ''获取页数，其实是获取共多少行.
-    Public Function getPageCount() As Integer
+    ''获取共多少行.
+    Public Function getRecordCount() As Integer
         ' Same filter as the list, so the pager's total matches the rows that can be shown.
         SqlString = "select Count(*) as theCount from ProductOrder WHERE IsOrderConformed=false"
         ''数据库连接赋值（库保存到connStr）
@@ -114,7 +114,7 @@ Public Class Admin_Order_Manage
 
         '响应
         myConn.Open()
-        ' Count(*) is already whole, so Ceiling changes nothing. This returns rows, not pages.
+        ' Count(*) is already whole, so Ceiling changes nothing.
         Dim myCount As Double = myCmd.ExecuteScalar()
         myConn.Close()
         '取大值

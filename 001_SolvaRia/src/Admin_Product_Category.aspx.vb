@@ -103,8 +103,8 @@ Public Class Admin_Product_Category
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             ' The delete LinkButton is taken as the second control of the fifth cell. Moving that
             ' column or changing its template breaks this cast.
-            Dim cellDG1 As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
-            cellDG1.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
+            Dim lbDel As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
+            lbDel.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
 

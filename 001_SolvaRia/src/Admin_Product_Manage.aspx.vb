@@ -44,7 +44,7 @@ Public Class Admin_Product_Manage
         ' arithmetic read it.
         If Not Page.IsPostBack Then
             '设置分页
-            pager.RecordCount = Me.getPageCount()
+            pager.RecordCount = Me.getRecordCount()
 
             BindData()
         End If
@@ -54,19 +54,20 @@ Public Class Admin_Product_Manage
     '包括：Product和ProductCategory两个表通过ProductCategoryID字段进行内连接，
     '      按照ProductAddDate字段降序查询
     Public Sub BindData()
-        '用当前页计算j值
-        Dim j As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
+        '用当前页计算rowsBefore值
+        Dim rowsBefore As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
 
 
-        '用不同的j值分页
+        '用不同的rowsBefore值分页
         If pager.CurrentPageIndex = 1 Then
-            ' Page 1 takes the newest PageSize rows directly. Later pages skip the j newest rows:
-            ' with PageSize 10 on page 3, j = 20, so the 20 newest ProductIDs are excluded and the
-            ' next 10 are taken. ProductID orders rows of the same date, so none is skipped.
+            ' Page 1 takes the newest PageSize rows directly. Later pages skip the rowsBefore newest
+            ' rows: with PageSize 10 on page 3, rowsBefore = 20, so the 20 newest ProductIDs are
+            ' excluded and the next 10 are taken. ProductID orders rows of the same date, so none is
+            ' skipped.
             SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) order by ProductAddDate DESC,ProductID DESC "
         Else
-            '是先从ProductAddDate的倒叙里数掉j个，再从剩余的记录里取出PageSize个，排序方式和前面的一样是desc
-            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where ProductID not in (select top " & j & " ProductID from Product order by ProductAddDate DESC,ProductID DESC) order by ProductAddDate DESC,ProductID DESC "
+            '是先从ProductAddDate的倒叙里数掉rowsBefore个，再从剩余的记录里取出PageSize个，排序方式和前面的一样是desc
+            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where ProductID not in (select top " & rowsBefore & " ProductID from Product order by ProductAddDate DESC,ProductID DESC) order by ProductAddDate DESC,ProductID DESC "
         End If
 
         myConn = New OleDb.OleDbConnection(connStr)
@@ -84,19 +85,19 @@ Public Class Admin_Product_Manage
     End Sub
 
     Public Sub BindDataDetail(ByVal classType As String, ByVal ClassID As Integer)
-        '用当前页计算j值
-        Dim j As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
+        '用当前页计算rowsBefore值
+        Dim rowsBefore As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
 
 
-        '用不同的j值分页
+        '用不同的rowsBefore值分页
         If pager.CurrentPageIndex = 1 Then
             ' classType is spliced into the SQL as a column name, and the callers pass
-            ' "ProductCategoryID". The subquery repeats the filter so that j counts only rows of
-            ' that category.
+            ' "ProductCategoryID". The subquery repeats the filter so that rowsBefore counts only
+            ' rows of that category.
             SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC "
         Else
-            '是先从ProductAddDate的倒叙里数掉j个，再从剩余的记录里取出PageSize个，排序方式和前面的一样是desc
-            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where (ProductID not in (select top " & j & " ProductID from Product where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC)) and Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC "
+            '是先从ProductAddDate的倒叙里数掉rowsBefore个，再从剩余的记录里取出PageSize个，排序方式和前面的一样是desc
+            SqlString = "select top " & pager.PageSize & " ProductID,Product.ProductCategoryID,ProductCategoryName,ProductName,ProductPrice,ProductVipPrice,ProductAddDate from (Product INNER JOIN ProductCategory ON Product.ProductCategoryID=ProductCategory.ProductCategoryID) where (ProductID not in (select top " & rowsBefore & " ProductID from Product where Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC)) and Product." & classType & "=" & ClassID & " order by ProductAddDate DESC,ProductID DESC "
         End If
 
         myConn = New OleDb.OleDbConnection(connStr)
@@ -126,7 +127,7 @@ Public Class Admin_Product_Manage
     End Sub
 
     '返回分页时需要的记录总数
-    Public Function getPageCount() As Integer
+    Public Function getRecordCount() As Integer
         '执行sql语句，获得符合要求的记录的总数
         SqlString = "select Count(*) as theCount from Product"
         myConn = New OleDb.OleDbConnection(connStr)
@@ -136,12 +137,11 @@ Public Class Admin_Product_Manage
         Dim iCount As Double = myCmd.ExecuteScalar()
         myConn.Close()
 
-        ' Returns the number of rows, not of pages; the caller stores it in RecordCount.
         Return CInt(Math.Ceiling(iCount))
     End Function
 
     '返回分页时需要的记录总数
-    Public Function getPageCount(ByVal classType As String, ByVal ClassID As Integer) As Integer
+    Public Function getRecordCount(ByVal classType As String, ByVal ClassID As Integer) As Integer
         '执行sql语句，获得符合要求的记录的总数
         SqlString = "select Count(*) as theCount from Product where " & classType & "=" & ClassID
         myConn = New OleDb.OleDbConnection(connStr)
@@ -183,9 +183,9 @@ Public Class Admin_Product_Manage
         myConn.Close()
         ' Counts and binds again the list on show: all products, or the chosen category.
         If Me.ViewState("currentclass") = 0 Then
-            pager.RecordCount = getPageCount()
+            pager.RecordCount = getRecordCount()
         Else
-            pager.RecordCount = getPageCount(Me.ViewState("currentclassfield"), Me.ViewState("classID"))
+            pager.RecordCount = getRecordCount(Me.ViewState("currentclassfield"), Me.ViewState("classID"))
         End If
         ChangePage(s, New PageChangedEventArgs(pager.CurrentPageIndex))
     End Sub
@@ -222,7 +222,7 @@ Public Class Admin_Product_Manage
         ' before binding because the info text reads it.
         If iCmdName = "bigclass" Then
             '修改分页的记录条数
-            pager.RecordCount = getPageCount("ProductCategoryID", iID)
+            pager.RecordCount = getRecordCount("ProductCategoryID", iID)
             '重新绑定数据
             BindDataDetail("ProductCategoryID", iID)
 

@@ -44,12 +44,12 @@ Public Class Admin_SiteInfo_Manage
 
     Sub BindData()
 
-        pager.RecordCount = getPageCount()
-        Dim n As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
+        pager.RecordCount = getRecordCount()
+        Dim rowsBefore As Integer = (pager.CurrentPageIndex - 1) * pager.PageSize
         If pager.CurrentPageIndex = 1 Then
             SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample order by Site_Add_Date DESC,Site_ID DESC "
         Else
-            SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample where Site_ID not in (select top " & n & " Site_ID from SiteExample order by Site_Add_Date DESC,Site_ID DESC) order by Site_Add_Date DESC,Site_ID DESC "
+            SqlString = "select top " & pager.PageSize & " Site_ID,Site_Name,Site_Add_Date from SiteExample where Site_ID not in (select top " & rowsBefore & " Site_ID from SiteExample order by Site_Add_Date DESC,Site_ID DESC) order by Site_Add_Date DESC,Site_ID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -65,7 +65,7 @@ Public Class Admin_SiteInfo_Manage
         pager.CustomInfoText += " 共<font color=blue><b>" + pager.PageCount.ToString() + "</b></font>页"
         pager.CustomInfoText += " 第<font color=red><b>" + pager.CurrentPageIndex.ToString() + "</b></font>页"
     End Sub
-    Function getPageCount() As Integer
+    Function getRecordCount() As Integer
         SqlString = "select Count(*) as theCount from SiteExample"
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
@@ -76,9 +76,9 @@ Public Class Admin_SiteInfo_Manage
     End Function
     Sub ItemDataBound(ByVal s As Object, ByVal e As DataGridItemEventArgs)
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
-            Dim obj As System.Web.UI.WebControls.LinkButton
-            obj = CType(e.Item.Cells(4).Controls(1), LinkButton)
-            obj.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
+            Dim lbDel As System.Web.UI.WebControls.LinkButton
+            lbDel = CType(e.Item.Cells(4).Controls(1), LinkButton)
+            lbDel.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
     Sub lb_del(ByVal s As Object, ByVal e As DataGridCommandEventArgs)

@@ -49,17 +49,17 @@ Public Class Admin_User_Manage
     Sub BindData()
         ' RecordCount is set first because the pager works out PageCount from RecordCount and
         ' PageSize, and the info text below reads that value.
-        pager.RecordCount = getPageCount()
-        Dim CountPage As Integer
+        pager.RecordCount = getRecordCount()
+        Dim rowsBefore As Integer
         ' This is the number of rows to skip before the current page. For example, page 3 with a
         ' page size of 10 skips 20 rows.
-        CountPage = (pager.CurrentPageIndex - 1) * pager.PageSize
+        rowsBefore = (pager.CurrentPageIndex - 1) * pager.PageSize
         If pager.CurrentPageIndex = 1 Then
             SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] ORDER BY UserDateAdd DESC,UserID DESC "
         Else
-            ' This takes the next PageSize rows that are not among the newest CountPage users,
+            ' This takes the next PageSize rows that are not among the newest rowsBefore users,
             ' so every page keeps the newest-first order.
-            SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] WHERE UserID NOT IN (SELECT TOP " & CountPage & " UserID FROM [User] ORDER BY UserDateAdd DESC,UserID DESC) ORDER BY UserDateAdd DESC,UserID DESC "
+            SqlString = "SELECT TOP " & pager.PageSize & " UserID,UserName,UserEmail,UserQQ,UserDateAdd FROM [User] WHERE UserID NOT IN (SELECT TOP " & rowsBefore & " UserID FROM [User] ORDER BY UserDateAdd DESC,UserID DESC) ORDER BY UserDateAdd DESC,UserID DESC "
         End If
         myConn = New OleDbConnection(connStr)
         myConn.Open()
@@ -78,9 +78,9 @@ Public Class Admin_User_Manage
     End Sub
 
     ''' <summary>
-    ''' This returns the total number of rows in [User], not a page count.
+    ''' This returns the total number of rows in [User].
     ''' </summary>
-    Function getPageCount() As Integer
+    Function getRecordCount() As Integer
         SqlString = "select Count(*) as theCount from [User]"
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
@@ -94,8 +94,8 @@ Public Class Admin_User_Manage
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             ' This depends on the grid layout: the delete LinkButton is the second control in the
             ' eighth cell. If the confirm box is cancelled, the postback does not happen.
-            Dim dtID As LinkButton = CType(e.Item.Cells(7).Controls(1), LinkButton)
-            dtID.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
+            Dim lbDel As LinkButton = CType(e.Item.Cells(7).Controls(1), LinkButton)
+            lbDel.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
 

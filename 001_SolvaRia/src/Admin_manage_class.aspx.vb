@@ -87,8 +87,8 @@ Public Class Admin_manage_class
     End Sub
     Sub updateClass(ByVal s As Object, ByVal e As DataGridCommandEventArgs)
         If IsValid Then
-            Dim myC1 As TextBox = e.Item.FindControl("BigClassName")
-            Dim myC2 As TextBox = e.Item.FindControl("BigClassOrder")
+            Dim myBigClassName As TextBox = e.Item.FindControl("BigClassName")
+            Dim myBigClassOrder As TextBox = e.Item.FindControl("BigClassOrder")
 
             myConn = New OleDbConnection(connStr)
             sqlstring = "Update BigClass Set bc_name=@bc_name,bc_order=@bc_order where bc_id=@bc_id"
@@ -96,10 +96,10 @@ Public Class Admin_manage_class
             ' Parameters bind by position, so this order must match the placeholders in the
             ' UPDATE.
             myCmd.Parameters.Add(New OleDbParameter("@bc_name", OleDbType.VarChar, 50))
-            myCmd.Parameters("@bc_name").Value = myC1.Text
+            myCmd.Parameters("@bc_name").Value = myBigClassName.Text
             myCmd.Parameters.Add(New OleDbParameter("@bc_order", OleDbType.Integer))
             ' CInt throws if the order text is not a number.
-            myCmd.Parameters("@bc_order").Value = CInt(myC2.Text)
+            myCmd.Parameters("@bc_order").Value = CInt(myBigClassOrder.Text)
             myCmd.Parameters.Add(New OleDbParameter("@bc_id", OleDbType.Integer))
             ' DataKeys is indexed by the row's position in the grid and yields that row's key.
             myCmd.Parameters("@bc_id").Value = myDG1.DataKeys(e.Item.ItemIndex)
@@ -115,10 +115,10 @@ Public Class Admin_manage_class
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             ' Expects the delete LinkButton to be the second control of the fifth cell; any other
             ' layout breaks the cast.
-            Dim myLb1 As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
+            Dim lbDel As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
             ' If the user cancels the confirm box, the script returns false and no postback
             ' happens.
-            myLb1.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
+            lbDel.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
     Sub deleteClass(ByVal a As Object, ByVal e As DataGridCommandEventArgs)
@@ -167,14 +167,14 @@ Public Class Admin_manage_class
                 Response.Write("<script LANGUAGE='javascript'>alert('名称已经存在！！');history.go(-1);</script>")
                 Exit Sub
             End If
-            Dim aaa As Integer = Admin_class.OperatorMyClass.getCurrentOrder("BigClass", connStr)
+            Dim order As Integer = Admin_class.OperatorMyClass.getCurrentOrder("BigClass", connStr)
             sqlstring = "insert into BigClass (bc_name,bc_order) values (@bc_name,@bc_order)"
             myConn = New OleDbConnection(connStr)
             myConn.Open()
             myCmd = New OleDbCommand(sqlstring, myConn)
             myCmd.Parameters.Add("@bc_name", Trim(txt_bigclass.Text))
             myCmd.Parameters.Add(New OleDbParameter("@bc_order", OleDbType.Integer))
-            myCmd.Parameters("@bc_order").Value = aaa
+            myCmd.Parameters("@bc_order").Value = order
             myCmd.ExecuteNonQuery()
             myConn.Close()
             ' The redirect reloads the page without a postback, so the grids rebind with the new
@@ -195,7 +195,7 @@ Public Class Admin_manage_class
             End If
             ' Passes the big class selected in Session. If none was selected, CInt below turns the
             ' missing value into 0.
-            Dim aaa As Integer = Admin_class.OperatorMyClass.getCurrentOrder("SmallClass", connStr, "bc_id", CStr(Session.Item("mybigclassID")))
+            Dim order As Integer = Admin_class.OperatorMyClass.getCurrentOrder("SmallClass", connStr, "bc_id", CStr(Session.Item("mybigclassID")))
             sqlstring = "insert into SmallClass (sc_name,bc_id,sc_order) values (@sc_name,@bc_id,@sc_order)"
             myConn = New OleDbConnection(connStr)
             myConn.Open()
@@ -204,7 +204,7 @@ Public Class Admin_manage_class
             myCmd.Parameters.Add(New OleDbParameter("@bc_id", OleDbType.Integer))
             myCmd.Parameters("@bc_id").Value = CInt(Session.Item("mybigclassID"))
             myCmd.Parameters.Add(New OleDbParameter("@sc_order", OleDbType.Integer))
-            myCmd.Parameters("@sc_order").Value = aaa
+            myCmd.Parameters("@sc_order").Value = order
             myCmd.ExecuteNonQuery()
             myConn.Close()
             Response.Redirect("Admin_manage_class.aspx")
@@ -245,18 +245,18 @@ Public Class Admin_manage_class
     End Sub
     Sub updatesmallClass(ByVal s As Object, ByVal e As DataGridCommandEventArgs)
         If IsValid Then
-            Dim myC1 As TextBox = e.Item.FindControl("SmallClassName")
-            Dim myC2 As TextBox = e.Item.FindControl("SmallClassOrder")
+            Dim mySmallClassName As TextBox = e.Item.FindControl("SmallClassName")
+            Dim mySmallClassOrder As TextBox = e.Item.FindControl("SmallClassOrder")
 
             myConn = New OleDbConnection(connStr)
             sqlstring = "Update SmallClass Set sc_name=@sc_name,sc_order=@sc_order where sc_id=@sc_id"
             myCmd = New OleDbCommand(sqlstring, myConn)
             myCmd.Parameters.Add(New OleDbParameter("@sc_name", OleDbType.VarChar, 50))
-            myCmd.Parameters("@sc_name").Value = myC1.Text
+            myCmd.Parameters("@sc_name").Value = mySmallClassName.Text
             myCmd.Parameters.Add(New OleDbParameter("@sc_order", OleDbType.Integer))
             ' As in updateClass, CInt throws on non-numeric text, and parameter order must match
             ' the placeholders.
-            myCmd.Parameters("@sc_order").Value = CInt(myC2.Text)
+            myCmd.Parameters("@sc_order").Value = CInt(mySmallClassOrder.Text)
             myCmd.Parameters.Add(New OleDbParameter("@sc_id", OleDbType.Integer))
             myCmd.Parameters("@sc_id").Value = myDG2.DataKeys(e.Item.ItemIndex)
 
@@ -271,8 +271,8 @@ Public Class Admin_manage_class
         If e.Item.ItemType <> ListItemType.Header And e.Item.ItemType <> ListItemType.Footer Then
             ' Same layout assumption as the big-class grid: the delete button is the second
             ' control in the fifth cell.
-            Dim myLb1 As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
-            myLb1.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
+            Dim lbDel As LinkButton = CType(e.Item.Cells(4).Controls(1), LinkButton)
+            lbDel.Attributes.Add("onclick", "Javascript:return confirm('你确定要删除吗?');")
         End If
     End Sub
     Sub deletesmallClass(ByVal s As Object, ByVal e As DataGridCommandEventArgs)

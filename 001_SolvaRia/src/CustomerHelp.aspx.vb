@@ -41,8 +41,8 @@ Public Class CustomerHelp
                 Dim HuiKuan As HuiKuan = CType(LoadControl("/Usercontrols/CustomerHelp/HuiKuan.ascx"), HuiKuan)
                 phd.Controls.Add(HuiKuan)
             Case "LiuCheng"
-                Dim LiuChen As LiuCheng = CType(LoadControl("/Usercontrols/CustomerHelp/LiuCheng.ascx"), LiuCheng)
-                phd.Controls.Add(LiuChen)
+                Dim LiuCheng As LiuCheng = CType(LoadControl("/Usercontrols/CustomerHelp/LiuCheng.ascx"), LiuCheng)
+                phd.Controls.Add(LiuCheng)
             Case "JiaGe"
                 Dim JiaGe As JiaGe = CType(LoadControl("/Usercontrols/CustomerHelp/JiaGe.ascx"), JiaGe)
                 phd.Controls.Add(JiaGe)

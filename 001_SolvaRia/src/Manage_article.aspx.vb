@@ -36,7 +36,7 @@ Public Class Admin_manage_article
         connStr = System.Configuration.ConfigurationSettings.AppSettings("dbStr") & Server.MapPath(System.Configuration.ConfigurationSettings.AppSettings("dbPath"))
 
         If Not IsPostBack Then
-            pager.RecordCount = getPageCount()
+            pager.RecordCount = getRecordCount()
             BindData()
         End If
 
@@ -48,7 +48,7 @@ Public Class Admin_manage_article
         Dim SearchClassID As Integer = ArticleSearcher.SelectedClassValue
         Dim SearchWord As String = ArticleSearcher.artileTitle
 
-        pager.RecordCount = getPageCount(SearchClassID, SearchWord)
+        pager.RecordCount = getRecordCount(SearchClassID, SearchWord)
 
         '绑定数据
 
@@ -60,9 +60,9 @@ Public Class Admin_manage_article
     End Sub
 
     Public Sub BindSearchData(ByVal SearchID As Integer, ByVal SearchWord As String)
-        Dim PageAfter As Integer
-        '存储PageAfter会使现在的记录无效
-        PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
+        Dim rowsBefore As Integer
+        '当前页之前的记录数
+        rowsBefore = (pager.CurrentPageIndex - 1) * pager.PageSize
         Dim WordCount As Integer
 
         If pager.CurrentPageIndex = 1 Then
@@ -75,10 +75,10 @@ Public Class Admin_manage_article
         Else
             If SearchID = -1 Then
                 '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & PageAfter & " articleID from article where title like @word1 order by add_date DESC,articleID DESC)) and title like @word2 order by add_date DESC,articleID DESC "
+                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & rowsBefore & " articleID from article where title like @word1 order by add_date DESC,articleID DESC)) and title like @word2 order by add_date DESC,articleID DESC "
             Else
                 '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & PageAfter & " articleID from article where title like @word1 and bc_id=" & SearchID & " order by add_date DESC,articleID DESC)) and title like @word2 and article.bc_id =" & SearchID & " order by add_date DESC,articleID DESC "
+                SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & rowsBefore & " articleID from article where title like @word1 and bc_id=" & SearchID & " order by add_date DESC,articleID DESC)) and title like @word2 and article.bc_id =" & SearchID & " order by add_date DESC,articleID DESC "
             End If
             WordCount = 2
         End If
@@ -105,15 +105,15 @@ Public Class Admin_manage_article
     End Sub
 
     Public Sub BindData()
-        Dim PageAfter As Integer
-        '存储PageAfter会使现在的记录无效
-        PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
+        Dim rowsBefore As Integer
+        '当前页之前的记录数
+        rowsBefore = (pager.CurrentPageIndex - 1) * pager.PageSize
 
         If pager.CurrentPageIndex = 1 Then
             SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) order by add_date DESC,articleID DESC "
         Else
             '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where articleID not in (select top " & PageAfter & " articleID from article order by add_date DESC,articleID DESC) order by add_date DESC,articleID DESC "
+            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where articleID not in (select top " & rowsBefore & " articleID from article order by add_date DESC,articleID DESC) order by add_date DESC,articleID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -133,15 +133,15 @@ Public Class Admin_manage_article
     End Sub
 
     Public Sub BindDataDetail(ByVal classType As String, ByVal ClassID As Integer)
-        Dim PageAfter As Integer
-        '存储PageAfter会使现在的记录无效
-        PageAfter = (pager.CurrentPageIndex - 1) * pager.PageSize
+        Dim rowsBefore As Integer
+        '当前页之前的记录数
+        rowsBefore = (pager.CurrentPageIndex - 1) * pager.PageSize
 
         If pager.CurrentPageIndex = 1 Then
             SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC "
         Else
             '按articleID排除前面各页的文章，add_date相同的文章也不会漏掉.
-            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & PageAfter & " articleID from article where article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC)) and article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC "
+            SqlString = "select top " & pager.PageSize & " articleID,Article.bc_id,bc_name,Article.sc_id,sc_name,title,author,add_date from ((Article INNER JOIN BigClass ON Article.bc_id=BigClass.bc_id) INNER JOIN SmallClass ON Article.sc_id=SmallClass.sc_id) where (articleID not in (select top " & rowsBefore & " articleID from article where article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC)) and article." & classType & "=" & ClassID & " order by add_date DESC,articleID DESC "
         End If
 
         myConn = New OleDbConnection(connStr)
@@ -173,8 +173,8 @@ Public Class Admin_manage_article
         End If
     End Sub
 
-    '获取分页数目,文章目录浏览
-    Public Function getPageCount() As Integer
+    '获取记录总数,文章目录浏览
+    Public Function getRecordCount() As Integer
         SqlString = "select Count(*) as theCount from article"
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
@@ -189,7 +189,7 @@ Public Class Admin_manage_article
     End Function
 
     '文章搜索
-    Public Function getPageCount(ByVal SearchID As Integer, ByVal SearchWord As String) As Integer
+    Public Function getRecordCount(ByVal SearchID As Integer, ByVal SearchWord As String) As Integer
         If SearchID = -1 Then
             SqlString = "select Count(*) as theCount from article where title like @word1"
         Else
@@ -209,8 +209,8 @@ Public Class Admin_manage_article
         Return CType(Math.Ceiling(theCount), Integer)
     End Function
 
-    '获取分页数目,重载
-    Public Function getPageCount(ByVal classType As String, ByVal ClassID As Integer) As Integer
+    '获取记录总数,重载
+    Public Function getRecordCount(ByVal classType As String, ByVal ClassID As Integer) As Integer
         SqlString = "select Count(*) as theCount from article where " & classType & "=" & ClassID
         myConn = New OleDbConnection(connStr)
         myCmd = New OleDbCommand(SqlString, myConn)
@@ -251,11 +251,11 @@ Public Class Admin_manage_article
 
         '按删除前的列表（全部文章、搜索结果或类别）重新计数并绑定
         If CType(Me.ViewState("currentclass"), Integer) = 0 Then
-            pager.RecordCount = getPageCount()
+            pager.RecordCount = getRecordCount()
         ElseIf CType(Me.ViewState("currentclass"), Integer) = 10 Then
-            pager.RecordCount = getPageCount(CType(Me.ViewState("searchid"), Integer), CType(Me.ViewState("searchword"), String))
+            pager.RecordCount = getRecordCount(CType(Me.ViewState("searchid"), Integer), CType(Me.ViewState("searchword"), String))
         Else
-            pager.RecordCount = getPageCount(CType(Me.ViewState("currentclassfield"), String), CType(Me.ViewState("classID"), Integer))
+            pager.RecordCount = getRecordCount(CType(Me.ViewState("currentclassfield"), String), CType(Me.ViewState("classID"), Integer))
         End If
         ChangePage(s, New Wuqi.Webdiyer.PageChangedEventArgs(pager.CurrentPageIndex))
     End Sub
@@ -286,7 +286,7 @@ Public Class Admin_manage_article
         theID = CType(e.CommandArgument, Integer)
         Select Case e.CommandName
             Case "bigclass"
-                pager.RecordCount = getPageCount("bc_id", theID)
+                pager.RecordCount = getRecordCount("bc_id", theID)
                 '显示文章文章
                 BindDataDetail("bc_id", theID)
 
@@ -294,7 +294,7 @@ Public Class Admin_manage_article
                 Me.ViewState("currentclass") = 1
                 Me.ViewState("currentclassfield") = "bc_id"
             Case "smallclass"
-                pager.RecordCount = getPageCount("sc_id", theID)
+                pager.RecordCount = getRecordCount("sc_id", theID)
                 '显示文章文章
                 BindDataDetail("sc_id", theID)
 

@@ -80,10 +80,10 @@ Public Class User_Domain_Search
                     Me.lbl_Result.Text &= "无法定位你需要查询域名的WHOIS服务器,请及时更新数据库!<br>"
                 Else
                     ' Port 43 is the standard WHOIS port.
-                    Dim _stringBuilder As StringBuilder = dns.dns(Site, Domain, 43)
+                    Dim reply As StringBuilder = dns.dns(Site, Domain, 43)
                     ' Any reply without "no match", in any case, counts as registered, including
                     ' an empty reply.
-                    If Regex.IsMatch(_stringBuilder.ToString(), "no match", RegexOptions.IgnoreCase) = False Then
+                    If Regex.IsMatch(reply.ToString(), "no match", RegexOptions.IgnoreCase) = False Then
                         Me.lbl_Result.Text &= "<font color=blue>" & Server.HtmlEncode(Domain) & "</font>已经被注册！！<br>"
                     Else
                         Me.lbl_Result.Text += "<font color=blue>" & Server.HtmlEncode(Domain) & "</font>还未被注册！！<br>"

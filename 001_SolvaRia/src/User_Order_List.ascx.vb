@@ -60,20 +60,20 @@ Public Class User_Order_List
     Public Sub BindData()
         ' Total orders for this user; the pager's PageCount follows from it, e.g. 23 orders at 10
         ' per page give 3 pages.
-        pager.RecordCount = Me.getPageCount() '得到记录总数
-        Dim K As Integer 'sql中in值
+        pager.RecordCount = Me.getRecordCount() '得到记录总数
+        Dim rowsBefore As Integer 'sql中in值
 
-        ' K is the number of rows before the current page: page 3 with PageSize 10 skips the first
-        ' 20.
-        K = (pager.CurrentPageIndex - 1) * pager.PageSize
-        ' Page 1 needs no skip. Later pages skip the first K orders by OrderID, which also orders
-        ' orders of the same date, so no rows are lost.
+        ' rowsBefore is the number of rows before the current page: page 3 with PageSize 10 skips
+        ' the first 20.
+        rowsBefore = (pager.CurrentPageIndex - 1) * pager.PageSize
+        ' Page 1 needs no skip. Later pages skip the first rowsBefore orders by OrderID, which also
+        ' orders orders of the same date, so no rows are lost.
         If pager.CurrentPageIndex = 1 Then
             SqlString = "SELECT TOP " & pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
             "WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC "
         Else
             SqlString = "SELECT TOP " & pager.PageSize & " OrderID,ProductOrderID,ProductName,OrderPersonName,OrderPersonTel,ProductOrderPrice,IsOrderConformed,OrderAddDate FROM (ProductOrder INNER JOIN Product ON ProductOrder.ProductID=Product.ProductID) " & _
-            "WHERE OrderID NOT IN (SELECT TOP " & K & " OrderID FROM ProductOrder WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC) " & _
+            "WHERE OrderID NOT IN (SELECT TOP " & rowsBefore & " OrderID FROM ProductOrder WHERE UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC) " & _
             "AND UserID=" & Session("UserID") & " ORDER BY OrderAddDate DESC,OrderID DESC "
         End If
 
@@ -103,25 +103,24 @@ Public Class User_Order_List
         Me.BindData() '调用数据绑定及页面重新显示的函数
     End Sub
 
-    '工程名称:getPageCount() as Integer 
+    '工程名称:getRecordCount() as Integer 
     '参数：  无 
     '作用：  获取一共有多少条记录
-    Public Function getPageCount() As Integer '定义函数,返回当前用户一共有多少订单
+    Public Function getRecordCount() As Integer '定义函数,返回当前用户一共有多少订单
         ' Session UserID, set at login, must be present, or the WHERE clause ends with nothing
         ' after the equals sign.
         SqlString = "select Count(*) as theCount from ProductOrder WHERE UserID=" & Session("UserID")
         myConn = New OleDbConnection(connStr) '定义连接条件
         myCmd = New OleDbCommand(SqlString, myConn) '定义Sql语句
-        Dim ltc As Double '定义返回值类型
+        Dim theCount As Double '定义返回值类型
         myConn.Open()
         Try
-            ltc = CDbl(myCmd.ExecuteScalar())
+            theCount = CDbl(myCmd.ExecuteScalar())
         Finally
             myConn.Close()
         End Try
-        ' Ceiling of a whole count leaves it unchanged; the value returned is the number of
-        ' orders, not of pages.
-        Return CInt(Math.Ceiling(ltc)) '返回记录总数
+        ' Ceiling of a whole count leaves it unchanged.
+        Return CInt(Math.Ceiling(theCount)) '返回记录总数
     End Function
 
     '作用：订单的状态是一个Bit所以要用函数转变一下

@@ -6,7 +6,7 @@ Imports System.Web.Security
 
 Public Class Admin_login
     Inherits System.Web.UI.Page
-    Public myStr As String
+    Public validateCode As String
 
     Protected WithEvents Button1 As System.Web.UI.WebControls.Button
     Protected WithEvents Button2 As System.Web.UI.WebControls.Button
@@ -59,11 +59,11 @@ Public Class Admin_login
         Button2.Attributes.Add("onclick", "Reset();")
 
         '获得验证码
-        myStr = CType(Session("VNum"), String)
+        validateCode = CType(Session("VNum"), String)
 
         ' The code is taken out of the session, so each code serves one login attempt.
         Session.Remove("VNum")
-        Me.ViewState("myStr") = myStr
+        Me.ViewState("validateCode") = validateCode
 
         'Button2控件的客户端脚本事件
         Dim StrScript As String
@@ -82,7 +82,7 @@ Public Class Admin_login
 
     '自定义的过程
     Public Sub btn_login(ByVal s As Object, ByVal e As EventArgs)
-        If Len(CType(Me.ViewState("myStr"), String)) = 0 OrElse StrComp(txt_yzm.Text, CType(Me.ViewState("myStr"), String), CompareMethod.Text) <> 0 Then
+        If Len(CType(Me.ViewState("validateCode"), String)) = 0 OrElse StrComp(txt_yzm.Text, CType(Me.ViewState("validateCode"), String), CompareMethod.Text) <> 0 Then
             Response.Write("<script LANGUAGE='javascript'>alert('登录失败！验证码错误！');window.location='Admin_login.aspx';</script>")
             Exit Sub
         End If
