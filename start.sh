@@ -1,11 +1,11 @@
 #!/usr/bin/env bash
-# Starts the site: bash start.sh [PORT] [SITE_ROOT] (defaults 8080 and 001_SolvaRia/src; build first).
+# Starts the site: bash start.sh [PORT] [SITE_ROOT] (defaults 8080 and SolvaRia; build first).
 # Makes the database from db/db4.sql when missing, starts the WHOIS stand-in (port WHOIS_PORT,
 # default 43), fastcgi-mono-server4 for the site at / and nginx on PORT; Ctrl-C stops them all.
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
 port=${1:-8080}
-site=$(cd "${2:-$here/001_SolvaRia/src}" && pwd)
+site=$(cd "${2:-$here/SolvaRia}" && pwd)
 run=$(mktemp -d)
 [ -f "$site/db/db4.mdb" ] || sqlite3 "$site/db/db4.mdb" < "$site/db/db4.sql"
 trap 'kill $(jobs -p) 2>/dev/null; rm -rf "$run"' EXIT

@@ -4,7 +4,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 
-' Starts the built site once for all test classes: a copy of 001_SolvaRia/src with a fresh
+' Starts the built site once for all test classes: a copy of SolvaRia with a fresh
 ' database, served by the project's start.sh on a free port.
 Public Class SiteFixture
     Implements IDisposable
@@ -16,7 +16,7 @@ Public Class SiteFixture
     Public Sub New()
         Dim repo As String = Path.GetFullPath(GetType(SiteFixture).Assembly.GetCustomAttributes(Of AssemblyMetadataAttribute)().First(Function(a) a.Key = "RepoRoot").Value)
         Root = Path.Combine(Path.GetTempPath(), "solvaria-" & Guid.NewGuid().ToString("N"))
-        CopyFolder(Path.Combine(repo, "001_SolvaRia", "src"), Root)
+        CopyFolder(Path.Combine(repo, "SolvaRia"), Root)
         File.Delete(Path.Combine(Root, "db", "db4.mdb"))
         ' Test-only page in this copy, in the open images folder: shows the captcha text of the
         ' caller's session, or the session value that ?name= names.
